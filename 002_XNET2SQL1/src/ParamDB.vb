@@ -91,17 +91,17 @@ Public Class ParamDB
                                     ret2 = MsgBox("Coefficient vitesse non renseigné", MsgBoxStyle.Critical, "Erreur")
                                 Else
 
-                                    DB.db.I_host = host.Text
-                                    DB.db.I_port = Port.Text
-                                    DB.db.I_user = user.Text
+                                    DB.WeatherDatabase.I_host = host.Text
+                                    DB.WeatherDatabase.I_port = Port.Text
+                                    DB.WeatherDatabase.I_user = user.Text
                                     Try
-                                        DB.db.I_drv = driver.SelectedItem.ToString
+                                        DB.WeatherDatabase.I_drv = driver.SelectedItem.ToString
                                     Catch ex As Exception
 
                                     End Try
-                                    DB.db.I_pw = pw.Text
-                                    DB.db.I_db = database.Text
-                                    DB.db.I_table = table.Text
+                                    DB.WeatherDatabase.I_pw = pw.Text
+                                    DB.WeatherDatabase.I_db = database.Text
+                                    DB.WeatherDatabase.I_table = table.Text
                                     ret = True
 
                                 End If
@@ -129,13 +129,13 @@ Public Class ParamDB
 
 
     Private Sub Ecrit_Ini()
-        I_host = DB.db.I_host
-        I_port = DB.db.I_port
-        I_user = DB.db.I_user
-        I_drv = DB.db.I_drv
-        I_pw = DB.db.I_pw
-        I_db = DB.db.I_db
-        I_table = DB.db.I_table
+        I_host = DB.WeatherDatabase.I_host
+        I_port = DB.WeatherDatabase.I_port
+        I_user = DB.WeatherDatabase.I_user
+        I_drv = DB.WeatherDatabase.I_drv
+        I_pw = DB.WeatherDatabase.I_pw
+        I_db = DB.WeatherDatabase.I_db
+        I_table = DB.WeatherDatabase.I_table
 
         FileOpen(1, mon_fichierDB, OpenMode.Output)
         PrintLine(1, I_VERSION)
@@ -208,15 +208,15 @@ Public Class ParamDB
             Instance1.Checked = I_Instance1
             Instance2.Checked = Not I_Instance1
 
-            DB.db.I_host = I_host
-            DB.db.I_port = I_port
-            DB.db.I_user = I_user
-            DB.db.I_drv = I_drv
-            DB.db.I_pw = I_pw
-            DB.db.I_db = I_db
-            DB.db.I_Altitude = I_Altitude
-            DB.db.I_Latitude = I_Latitude
-            DB.db.I_Longitude = I_Longitude
+            DB.WeatherDatabase.I_host = I_host
+            DB.WeatherDatabase.I_port = I_port
+            DB.WeatherDatabase.I_user = I_user
+            DB.WeatherDatabase.I_drv = I_drv
+            DB.WeatherDatabase.I_pw = I_pw
+            DB.WeatherDatabase.I_db = I_db
+            DB.WeatherDatabase.I_Altitude = I_Altitude
+            DB.WeatherDatabase.I_Latitude = I_Latitude
+            DB.WeatherDatabase.I_Longitude = I_Longitude
 
             Check_Instance()
             Application.DoEvents()
@@ -227,7 +227,7 @@ Public Class ParamDB
         End If
     End Sub
     Private Sub driver_SelectedIndexChanged(sender As Object, e As EventArgs)
-        DB.db.I_drv = driver.SelectedItem.ToString
+        DB.WeatherDatabase.I_drv = driver.SelectedItem.ToString
     End Sub
 
     Private Sub Annule_Click(sender As Object, e As EventArgs) Handles Annule.Click
@@ -240,10 +240,10 @@ Public Class ParamDB
         Dim ret As Boolean = False
 
         If Not valide_entree() Then Exit Function
-        If DB.db.Connexion_DB() = True Then
-            If DB.db.db.State = ConnectionState.Open Then
+        If DB.WeatherDatabase.Connexion_DB() = True Then
+            If DB.WeatherDatabase.MainConnection.State = ConnectionState.Open Then
                 ret = True
-                DB.db.DéConnexion_DB()
+                DB.WeatherDatabase.DéConnexion_DB()
             End If
         End If
         Return ret

@@ -5,7 +5,7 @@ Imports System.IO
 ''' last stored timestamp. The shared fields keep their values from one timer pass to the next.
 ''' </summary>
 Public Class XNETDll
-    Public Shared DataRecord As DB.db._DATARECORD
+    Public Shared DataRecord As DB.WeatherDatabase._DATARECORD
     Public Shared lastTimestamp As String
     Public Shared NomFich As String
     Public Shared LastFichRecTZ As ULong              'dernier timestamp fichier
@@ -106,13 +106,13 @@ Public Class XNETDll
         Dim Champ As String
         Dim Datfich As Object = Nothing
         formexe.Timer2.Stop()
-        If DB.db.I_drv = Nothing Then
+        If DB.WeatherDatabase.I_drv = Nothing Then
             Exit Sub
         Else
-            DB.db.TestTS1()
-            DB.db.getTS1()
+            DB.WeatherDatabase.TestTS1()
+            DB.WeatherDatabase.getTS1()
 
-            DB.db.LastDBTstamp = DB.db.TstampInit
+            DB.WeatherDatabase.LastDBTstamp = DB.WeatherDatabase.TstampInit
 
             Try
                 copy_Fichier()
@@ -125,13 +125,13 @@ Public Class XNETDll
                 formexe.Timer2.Start()
                 Exit Sub
             End If
-            If Not DB.db.running Then Exit Sub
+            If Not DB.WeatherDatabase.running Then Exit Sub
             Try
 
                 FDate = IO.File.GetLastWriteTime(mon_fichierCOPY)
                 ' A copy older than the one seen on the previous pass is ignored unless
-                ' DB.db.Reprise_Charge is set.
-                If FDate < OldFDate And (Not DB.db.Reprise_Charge) Then
+                ' DB.WeatherDatabase.Reprise_Charge is set.
+                If FDate < OldFDate And (Not DB.WeatherDatabase.Reprise_Charge) Then
                     formexe.Timer2.Start()
                     Exit Sub
                 End If
@@ -200,10 +200,10 @@ Public Class XNETDll
                 ff = 0
                 If MyTimeZ.IsDaylightSavingTime(dDATE) Then ff = 3600
                 TstampTZ = Dat2Ts(CULng(LastRecDate.ToString)) + offset
-                RecDateTZ = CULng(DB.db.Ts2Dat(TstampTZ))
+                RecDateTZ = CULng(DB.WeatherDatabase.Ts2Dat(TstampTZ))
 
                 ' if the last record is before the last packet date stamp of the DB, Leave.
-                If DB.db.LastDBTstamp >= RecDate And RecDate > 0 Then
+                If DB.WeatherDatabase.LastDBTstamp >= RecDate And RecDate > 0 Then
                     formexe.Timer2.Start()
                     Exit Sub
                 End If
@@ -212,7 +212,7 @@ Public Class XNETDll
                 ' Rows already stored are then skipped by the TstampInit check.
                 For Sen = formexe.LigneNr To last - 1
 
-                    DataRecord = New DB.db._DATARECORD
+                    DataRecord = New DB.WeatherDatabase._DATARECORD
 
                     Try
 
@@ -239,7 +239,7 @@ Public Class XNETDll
 
                         ' Case 1 : We have a gap in data. weather station was turnedoff,linkusb disconnected..
 
-                        If DataRecord.packedTime > DB.db.TstampInit Then
+                        If DataRecord.packedTime > DB.WeatherDatabase.TstampInit Then
 
 
                             JD = #1/1/1970#
@@ -250,11 +250,11 @@ Public Class XNETDll
                             DataRecord.recdateTZ = tsNextPackar.ToString("yyyyMMddHHmm")
 
 
-                            If DB.db.LastDBTstamp < RecDate Then
+                            If DB.WeatherDatabase.LastDBTstamp < RecDate Then
 
 
                                 ' How many minutes since the last packet in our DB ...
-                                minutesSinceLastPak = (CLng(DataRecord.packedTime) - CLng(DB.db.LastDBTstamp)) / 60
+                                minutesSinceLastPak = (CLng(DataRecord.packedTime) - CLng(DB.WeatherDatabase.LastDBTstamp)) / 60
 
                                 ' Do it like cumulus does it... Ensure archivelinterval is 1 if we are catching
                                 ' up data...
@@ -272,7 +272,7 @@ Public Class XNETDll
                                     ' Telling us how many minutes since the last data record.
                                     DataRecord.archiveInterval = CByte(minutesSinceLastPak)
 
-                                    DB.db.DataRecordLive = DataRecord.packedTime
+                                    DB.WeatherDatabase.DataRecordLive = DataRecord.packedTime
 
                                     ' Now start reading for results to insert
                                     Try
@@ -295,7 +295,7 @@ Public Class XNETDll
                                         DataRecord.hiWindSpeed = (CSng(dd(12)) * 3.6) * I_CoeffVit
                                         DataRecord.windSpeed = (CSng(dd(13)) * 3.6) * I_CoeffVit
 
-                                        DataRecord.windchill = DB.db.WindChill(DataRecord.outsideTemp, DataRecord.windSpeed)
+                                        DataRecord.windchill = DB.WeatherDatabase.WindChill(DataRecord.outsideTemp, DataRecord.windSpeed)
                                         ' Rain is rounded to 0.1 before the coefficient, so the
                                         ' product can carry more decimals.
                                         DataRecord.rain = Math.Round(CSng(dd(15)), 1) * I_CoeffPluie
@@ -325,12 +325,12 @@ Public Class XNETDll
                                     End Try
 
 
-                                    DB.db.Last_DB_DATA()
-                                    DB.db.DataRecord = DataRecord
+                                    DB.WeatherDatabase.Last_DB_DATA()
+                                    DB.WeatherDatabase.DataRecord = DataRecord
                                     ' The results of Calcul_standards and scharge_DB do not stop
                                     ' the loop, and the timestamps below advance either way.
-                                    If Not DB.db.Calcul_standards() Then test = "ff"
-                                    If DB.db.scharge_DB() Then
+                                    If Not DB.WeatherDatabase.Calcul_standards() Then test = "ff"
+                                    If DB.WeatherDatabase.scharge_DB() Then
 
                                     End If
                                 End If ' do we have minutes of data to fill in ?
@@ -339,25 +339,25 @@ Public Class XNETDll
 
                             ' Both timestamps advance even when no record was stored, so the row
                             ' is not handled again.
-                            DB.db.TstampInit = DataRecord.packedTime
+                            DB.WeatherDatabase.TstampInit = DataRecord.packedTime
 
 
-                            DB.db.LastDBTstamp = DataRecord.packedTime
+                            DB.WeatherDatabase.LastDBTstamp = DataRecord.packedTime
                             formexe.MaJ_TexF(FDate.ToString)
                             formexe.MaJ_textB()
                             formexe.Affiche_Data()
 
-                            DB.db.TstampInit = DB.db.DataRecord.packedTime
+                            DB.WeatherDatabase.TstampInit = DB.WeatherDatabase.DataRecord.packedTime
 
-                            DB.db.LastDBTstamp = DataRecord.packedTime
-                            If Not DB.db.running Then
+                            DB.WeatherDatabase.LastDBTstamp = DataRecord.packedTime
+                            If Not DB.WeatherDatabase.running Then
                                 formexe.LigneNr = Sen
                                 Exit Sub
                             End If
                         End If ' packedTime
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                         MsgBox("Line " & ex.Message & "is not valid and will be skipped.")
-                        If Not DB.db.running Then
+                        If Not DB.WeatherDatabase.running Then
                             formexe.LigneNr = Sen
                             Exit Sub
                         End If
@@ -430,7 +430,7 @@ Public Class XNETDll
     End Function
 
     ''' <summary>
-    ''' When the file date cannot be read, DB.db.running is cleared, which makes Lit_Fichier stop at
+    ''' When the file date cannot be read, DB.WeatherDatabase.running is cleared, which makes Lit_Fichier stop at
     ''' its running check.
     ''' </summary>
     Public Shared Function History_exists(ByVal NomFich As String) As Boolean
@@ -440,7 +440,7 @@ Public Class XNETDll
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
             ' Nouvelle fonction date_fichier(fichier).. juste par sécurité
             If Not Date_fichier(NomFich) Then
-                DB.db.running = False
+                DB.WeatherDatabase.running = False
                 formexe.log("Fichier " & NomFich & "inaccessible !" & vbCr)
             Else
                 Return True

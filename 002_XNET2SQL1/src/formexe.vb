@@ -66,37 +66,37 @@ Friend Class formexe
         Try
 
             Line = LineInput(1)
-            DB.db.I_fichier = LineInput(1)
+            DB.WeatherDatabase.I_fichier = LineInput(1)
             I_auto = CShort(LineInput(1))
-            DB.db.Altitude = CSng(LineInput(1))
-            DB.db.TriggerHeat = CSng(LineInput(1))
-            DB.db.TriggerCool = CSng(LineInput(1))
+            DB.WeatherDatabase.Altitude = CSng(LineInput(1))
+            DB.WeatherDatabase.TriggerHeat = CSng(LineInput(1))
+            DB.WeatherDatabase.TriggerCool = CSng(LineInput(1))
             I_WL = CBool(LineInput(1))
-            DB.db.I_Out = CBool(LineInput(1))
+            DB.WeatherDatabase.I_Out = CBool(LineInput(1))
             WL.Checked = I_WL
             FileClose(1)
 
         Catch MyError
             FileClose(1)
         End Try
-        Altitude.Text = CStr(DB.db.Altitude)
+        Altitude.Text = CStr(DB.WeatherDatabase.Altitude)
         Try
             ' NumericUpDown rejects values outside its range (heating 12–25, cooling 16–30). The
             ' Catch then leaves the designer defaults on screen, and Cooling is not set if Heating
             ' fails.
-            Me.Heating.Value = DB.db.TriggerHeat
-            Me.Cooling.Value = DB.db.TriggerCool
+            Me.Heating.Value = DB.WeatherDatabase.TriggerHeat
+            Me.Cooling.Value = DB.WeatherDatabase.TriggerCool
         Catch MyError
         End Try
-        DB.db.running = IsRunning(False)
-        DB.db.METEO_LOG = mon_fichierLOG
+        DB.WeatherDatabase.running = IsRunning(False)
+        DB.WeatherDatabase.METEO_LOG = mon_fichierLOG
         ' I_auto 0 maps to Unchecked and 1 to Checked.
         AutomatiqueToolStripMenuItem.CheckState = CType(I_auto, CheckState)
 
 
-        XNETDll.NomFich = DB.db.I_fichier
-        NomFich.Text = DB.db.I_fichier            ' nom du fichier par défaut
-        XNETDll.Date_fichier(DB.db.I_fichier)              ' cherche la date du fichier        
+        XNETDll.NomFich = DB.WeatherDatabase.I_fichier
+        NomFich.Text = DB.WeatherDatabase.I_fichier            ' nom du fichier par défaut
+        XNETDll.Date_fichier(DB.WeatherDatabase.I_fichier)              ' cherche la date du fichier        
         DateFich.Text = Format(XNETDll.D_F, "yyyy MM dd HH:mm")
 
 
@@ -113,7 +113,7 @@ Friend Class formexe
     End Sub
 
     ''' <summary>
-    ''' Returns its argument so callers set DB.db.running and the menu state in one statement. While
+    ''' Returns its argument so callers set DB.WeatherDatabase.running and the menu state in one statement. While
     ''' running, Setup and Quitte are disabled so settings cannot change mid-load.
     ''' </summary>
     Private Function IsRunning(ByVal xrunning As Boolean) As Boolean
@@ -153,40 +153,40 @@ Friend Class formexe
         If Altitude.Text = "" Then
             retour = MsgBox("Altitude non renseignée", vbCritical, "Erreur")
         Else
-            DB.db.Altitude = CSng(Altitude.Text)
-            DB.db.Altitude = DB.db.Altitude
+            DB.WeatherDatabase.Altitude = CSng(Altitude.Text)
+            DB.WeatherDatabase.Altitude = DB.WeatherDatabase.Altitude
 
-            XNETDll.NomFich = DB.db.I_fichier
+            XNETDll.NomFich = DB.WeatherDatabase.I_fichier
             ' Gestion accumulation Pluie
-            DB.db.PluieTot = True   'Calcul du cumul pluie dans CalcLast100 au redémarage
+            DB.WeatherDatabase.PluieTot = True   'Calcul du cumul pluie dans CalcLast100 au redémarage
 
-            DB.db.running = IsRunning(True)
-            DB.db.Reprise_Charge = True ' permet la mise à jour du cumul
+            DB.WeatherDatabase.running = IsRunning(True)
+            DB.WeatherDatabase.Reprise_Charge = True ' permet la mise à jour du cumul
             ' RAZ Détection des palpitations
-            ReDim DB.db.myhits(15)
+            ReDim DB.WeatherDatabase.myhits(15)
             ' Reads the file once right away so the first records don't wait 10 s for Timer2.
             XNETDll.Lit_Fichier()
 
             Timer2.Start()        '  Lancement du timer de chargement
-            DB.db.getTS1()
+            DB.WeatherDatabase.getTS1()
 
-            DB.db.LastDBTstamp = DB.db.TstampInit
-            XNETDll.LastDBTstamp = DB.db.LastDBTstamp
-            total_pluie = DB.db.pluie_tot()
+            DB.WeatherDatabase.LastDBTstamp = DB.WeatherDatabase.TstampInit
+            XNETDll.LastDBTstamp = DB.WeatherDatabase.LastDBTstamp
+            total_pluie = DB.WeatherDatabase.pluie_tot()
         End If
 
     End Sub
 
     Private Sub Arret_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         GroupVWS.Enabled = True
-        DB.db.running = IsRunning(False)
+        DB.WeatherDatabase.running = IsRunning(False)
     End Sub
 
 
     Private Sub AutomatiqueToolStripMenuItem_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         ' CShort of a CheckState gives 0 unchecked, 1 checked, 2 indeterminate.
         I_auto = CShort(AutomatiqueToolStripMenuItem.CheckState)
-        If I_auto = CheckState.Checked And DB.db.running = False Then Charge()
+        If I_auto = CheckState.Checked And DB.WeatherDatabase.running = False Then Charge()
     End Sub
 
     ''' <summary>
@@ -198,7 +198,7 @@ Friend Class formexe
         Dim myException As System.Exception
         Dim retour As MsgBoxResult
 
-        DB.db.Altitude = CSng(Altitude.Text)
+        DB.WeatherDatabase.Altitude = CSng(Altitude.Text)
         I_auto = CShort(AutomatiqueToolStripMenuItem.CheckState)
         I_WL = WL.Checked
         Try
@@ -210,11 +210,11 @@ Friend Class formexe
         End Try
 
         PrintLine(1, I_VERSION)
-        PrintLine(1, DB.db.I_fichier)
+        PrintLine(1, DB.WeatherDatabase.I_fichier)
         PrintLine(1, I_auto)
-        PrintLine(1, DB.db.Altitude)
-        PrintLine(1, DB.db.TriggerHeat)
-        PrintLine(1, DB.db.TriggerCool)
+        PrintLine(1, DB.WeatherDatabase.Altitude)
+        PrintLine(1, DB.WeatherDatabase.TriggerHeat)
+        PrintLine(1, DB.WeatherDatabase.TriggerCool)
         PrintLine(1, I_WL)
 
         FileClose(1)
@@ -282,16 +282,16 @@ Friend Class formexe
             End Try
             FileClose(1)
 
-            DB.db.I_host = I_host
-            DB.db.I_port = I_port
-            DB.db.I_user = I_user
-            DB.db.I_drv = I_drv
-            DB.db.I_pw = I_pw
-            DB.db.I_db = I_db
-            DB.db.I_table = I_table
-            DB.db.I_Altitude = I_Altitude
-            DB.db.I_Latitude = I_Latitude
-            DB.db.I_Longitude = I_Longitude
+            DB.WeatherDatabase.I_host = I_host
+            DB.WeatherDatabase.I_port = I_port
+            DB.WeatherDatabase.I_user = I_user
+            DB.WeatherDatabase.I_drv = I_drv
+            DB.WeatherDatabase.I_pw = I_pw
+            DB.WeatherDatabase.I_db = I_db
+            DB.WeatherDatabase.I_table = I_table
+            DB.WeatherDatabase.I_Altitude = I_Altitude
+            DB.WeatherDatabase.I_Latitude = I_Latitude
+            DB.WeatherDatabase.I_Longitude = I_Longitude
             Application.DoEvents()
         Else
             I_Instance1 = True
@@ -305,7 +305,7 @@ Friend Class formexe
     Private Sub formexe_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         ' ***  init au lancement  ***
 
-        DB.db.I_Out = False
+        DB.WeatherDatabase.I_Out = False
         Dim secDansTZ As Short
 
         Dim myTimeZone As getTimeZoneTest.TIME_ZONE_INFORMATION
@@ -314,7 +314,7 @@ Friend Class formexe
         secDansTZ = CShort((myTimeZone.Bias * -1) / 60)
 
         ' Récup TS dernier enregistrement
-        ChargeTSSaving()
+        DB.WeatherDatabase.getTS1()
 
         Lit_DB()
 
@@ -361,10 +361,10 @@ Friend Class formexe
     ''' </summary>
     Public Sub quitte_prog()
         Try
-            DB.db.I_Out = True
+            DB.WeatherDatabase.I_Out = True
             Shell_NotifyIcon(2, IconeT)
-            DB.db.DéConnexion_DB1() ' BD de comparaison des enregistrements pour éviter la double saisie
-            DB.db.DéConnexion_DB()
+            DB.WeatherDatabase.DéConnexion_DB1() ' BD de comparaison des enregistrements pour éviter la double saisie
+            DB.WeatherDatabase.DéConnexion_DB()
             sauve_ini()
         Catch myException As System.Exception
         End Try
@@ -471,10 +471,10 @@ Friend Class formexe
             OpenFileDialog1.FilterIndex = 1
             If OpenFileDialog1.ShowDialog(Me) = DialogResult.OK Then
                 Me.NomFich.Text = OpenFileDialog1.FileName
-                DB.db.I_fichier = NomFich.Text
+                DB.WeatherDatabase.I_fichier = NomFich.Text
                 sauve_ini()
-                XNETDll.NomFich = DB.db.I_fichier
-                If XNETDll.History_exists(DB.db.I_fichier) = False Then
+                XNETDll.NomFich = DB.WeatherDatabase.I_fichier
+                If XNETDll.History_exists(DB.WeatherDatabase.I_fichier) = False Then
                     quitte_prog()
                 End If
 
@@ -487,14 +487,14 @@ Friend Class formexe
     End Sub
 
     ''' <summary>
-    ''' Also fires when Value is set in code, as in Lit_Ini and WLLoad, keeping DB.db in step with
+    ''' Also fires when Value is set in code, as in Lit_Ini and WLLoad, keeping DB.WeatherDatabase in step with
     ''' the controls.
     ''' </summary>
     Private Sub Cooling_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cooling.ValueChanged
-        DB.db.TriggerCool = CSng(Cooling.Value)
+        DB.WeatherDatabase.TriggerCool = CSng(Cooling.Value)
     End Sub
     Private Sub Heating_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Heating.ValueChanged
-        DB.db.TriggerHeat = CSng(Heating.Value)
+        DB.WeatherDatabase.TriggerHeat = CSng(Heating.Value)
     End Sub
 
     Private Sub DémarrerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DémarrerToolStripMenuItem.Click
@@ -505,7 +505,7 @@ Friend Class formexe
         ' Enable controls
 
         GroupVWS.Enabled = True
-        DB.db.running = IsRunning(False)
+        DB.WeatherDatabase.running = IsRunning(False)
     End Sub
 
     Private Sub QuitteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles QuitteToolStripMenuItem.Click
@@ -530,7 +530,7 @@ Friend Class formexe
         MessageBox.Show(str)
     End Sub
     ''' <summary>
-    ''' With the standard checked, both thresholds get DB.db.F2C(65), so heating and cooling share
+    ''' With the standard checked, both thresholds get DB.WeatherDatabase.F2C(65), so heating and cooling share
     ''' one base and the user can't edit them.
     ''' </summary>
     Private Sub WLLoad(ByVal F65 As Boolean)
@@ -539,10 +539,10 @@ Friend Class formexe
             GroupBox3.Enabled = False
             Heating.Enabled = False
             Cooling.Enabled = False
-            Cooling.Value = DB.db.F2C(65)
-            Heating.Value = DB.db.F2C(65)
-            DB.db.TriggerHeat = DB.db.F2C(65)
-            DB.db.TriggerCool = DB.db.F2C(65)
+            Cooling.Value = DB.WeatherDatabase.F2C(65)
+            Heating.Value = DB.WeatherDatabase.F2C(65)
+            DB.WeatherDatabase.TriggerHeat = DB.WeatherDatabase.F2C(65)
+            DB.WeatherDatabase.TriggerCool = DB.WeatherDatabase.F2C(65)
 
         Else
             GroupBox3.Enabled = True
@@ -558,7 +558,7 @@ Friend Class formexe
     ' Affiche l'enregistrement  en cours dans le groupe des données au fur et à mesure du défilement
     ' du fichier Data2
     Public Sub Affiche_Data()
-        ABaro.Text = DB.db.VN(CDbl(XNETDll.DataRecord.sealevelpressure)).ToString()
+        ABaro.Text = DB.WeatherDatabase.VN(CDbl(XNETDll.DataRecord.sealevelpressure)).ToString()
         AGust.Text = XNETDll.DataRecord.hiWindSpeed.ToString()
         AWind.Text = XNETDll.DataRecord.windSpeed.ToString()
         ADir.Text = XNETDll.DataRecord.windDirection.ToString()
@@ -606,7 +606,7 @@ Friend Class formexe
     ''' </summary>
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         Timer2.Stop()    ' arret  
-        If DB.db.running = True Then
+        If DB.WeatherDatabase.running = True Then
             Timer2.Start()
             XNETDll.Lit_Fichier()
         End If
@@ -620,11 +620,11 @@ Friend Class formexe
     ''' </summary>
     Public Function Attente_DB() As Boolean
         ' gestion timer
-        DB.db.log("Perte d'accès DB " & Now.ToString & " " & DB.db.DataRecord.recdateTZ.ToString)
+        DB.WeatherDatabase.log("Perte d'accès DB " & Now.ToString & " " & DB.WeatherDatabase.DataRecord.recdateTZ.ToString)
 
         DBwait = New Timers.Timer()
         AddHandler DBwait.Elapsed, AddressOf finTime
-        DB.db.retry = True ' début => retente connexion DB
+        DB.WeatherDatabase.retry = True ' début => retente connexion DB
         ' One Elapsed per Start. Each try is started explicitly inside the loop.
         DBwait.AutoReset = False
         DBwait.Interval = 5000 '(en millisecondes) 5 secondes
@@ -638,14 +638,14 @@ Friend Class formexe
                 DBwait.Enabled = True
                 ' Arrêter sets running to False. This check lets the user leave the wait between
                 ' two tries.
-                If DB.db.running = False Then
-                    DB.db.retry = False
+                If DB.WeatherDatabase.running = False Then
+                    DB.WeatherDatabase.retry = False
                     DBwait.Close()
                     Dim vec As TimeSpan = Now.TimeOfDay
-                    DB.db.log("Accès DB KO arrêt manuel du chargement" & vec.ToString)
+                    DB.WeatherDatabase.log("Accès DB KO arrêt manuel du chargement" & vec.ToString)
                     Return True
                 End If
-                If DB.db.running = True Then
+                If DB.WeatherDatabase.running = True Then
                     f = True
                     DBwait.Start()
                     ' Keeps the UI responsive while finTime runs. The loop depends on finTime
@@ -653,14 +653,14 @@ Friend Class formexe
                     Do While f
                         Application.DoEvents()
                     Loop
-                    ' connectErr holds the result of DB.db.TraitConnect from finTime. True ends
+                    ' connectErr holds the result of DB.WeatherDatabase.TraitConnect from finTime. True ends
                     ' the wait.
                     If connectErr Then
                         ' enrgt et continue
-                        DB.db.retry = False
+                        DB.WeatherDatabase.retry = False
                         DBwait.Close()
                         Dim vec As TimeSpan = Now.TimeOfDay
-                        DB.db.log("Accès DB OK" & vec.ToString)
+                        DB.WeatherDatabase.log("Accès DB OK" & vec.ToString)
                         Return True ' ressort signalement OK et on continue à charger
                     End If
                 End If
@@ -674,7 +674,7 @@ Friend Class formexe
             End If
             DBwait.Close()
         Loop
-        DB.db.retry = False
+        DB.WeatherDatabase.retry = False
 
         Return True
 
@@ -703,7 +703,7 @@ Friend Class formexe
     Private Sub finTime(ByVal sender As Object, ByVal e As System.EventArgs)
         ' timer sur attente accès DB
         DBwait.Stop()
-        If DB.db.TraitConnect() Then
+        If DB.WeatherDatabase.TraitConnect() Then
             connectErr = True
         Else
             connectErr = False
@@ -730,9 +730,9 @@ Friend Class formexe
     ''' is left unchanged while the connection stays open.
     ''' </summary>
     Private Sub test_db()
-        If DB.db.db.State = ConnectionState.Closed Then
-            DB.db.Connexion_DB()
-            If DB.db.db.State = ConnectionState.Closed Then
+        If DB.WeatherDatabase.MainConnection.State = ConnectionState.Closed Then
+            DB.WeatherDatabase.Connexion_DB()
+            If DB.WeatherDatabase.MainConnection.State = ConnectionState.Closed Then
                 StatusLed.Image = My.Resources.led_rouge
             Else
                 StatusLed.Image = My.Resources.led_vert
@@ -744,7 +744,7 @@ Friend Class formexe
     Private Sub Timer3_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
 
         ' done lors du défilement
-        If DB.db.running = True Then test_db()
+        If DB.WeatherDatabase.running = True Then test_db()
 
     End Sub
 
