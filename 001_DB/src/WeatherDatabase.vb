@@ -34,8 +34,8 @@ Public Class WeatherDatabase
         Public time As Integer
         Public pt As POINTAPI
     End Structure
-    Public Shared MainConnection As OdbcConnection
-    Public Shared SecondaryConnection As OdbcConnection
+    Public Shared MainConnection As New OdbcConnection
+    Public Shared SecondaryConnection As New OdbcConnection
 
     Public Shared Station As String
     Public Shared cmd As OdbcCommand
@@ -128,7 +128,7 @@ Public Class WeatherDatabase
     Private Shared oldTstamp As ULong
     Private Shared windsun As WeatherDatabase._WINDSUN
     Public Shared myhits() As Integer
-    Private Shared MyDirAlpha() As String
+    Private Shared MyDirAlpha() As String = {"N", "NNE", "NE", "ENE", "E", "ESE", "SE", "SSE", "S", "SSO", "SO", "OSO", "O", "ONO", "NO", "NNO"}
     Private Shared TimeZone1 As Short
     Private Shared annees(,) As Long
 
@@ -368,7 +368,8 @@ Public Class WeatherDatabase
             End If
             finish_inserts(insert_OK)
 
-
+        Else
+            MySunCalc.Solar(ts00, DataRecord.solarRad, DataRecord.archiveInterval)
         End If
 
 
@@ -853,6 +854,7 @@ Public Class WeatherDatabase
                     Return True
                 End If
             End While
+            Reader.Close()
         Catch ex As Exception
 
         End Try
@@ -1555,10 +1557,9 @@ Public Class WeatherDatabase
             cmd = New OdbcCommand(chaine, MainConnection)
             Reader = cmd.ExecuteReader()
             Reader.Read()
-            If IsDBNull(Reader(0)) Then
-                Return 0
-            End If
-            Return Reader(0)
+            pluie_tot = If(IsDBNull(Reader(0)), 0, Reader(0))
+            Reader.Close()
+            Return pluie_tot
         Catch ex
             Reader.Close()
 
@@ -1593,6 +1594,7 @@ Public Class WeatherDatabase
                 Return True
 
             End If
+            Reader.Close()
         Catch ex
         End Try
         Return True
@@ -1714,7 +1716,9 @@ Public Class WeatherDatabase
                 Reader.Read()
 
                 i = Reader("table_name").ToString
+                Reader.Close()
             Catch ex
+                Reader.Close()
                 If Not NouvelleTable() Then
                     Return False
                 End If
@@ -1890,7 +1894,9 @@ Public Class WeatherDatabase
             cmd = New OdbcCommand(chaine, MainConnection)
             Reader = cmd.ExecuteReader
             Reader.Read()
-            DataRecord.daily_solarrad = Reader(0)
+            Dim moyenne As Object = Reader(0)
+            Reader.Close()
+            DataRecord.daily_solarrad = moyenne
 
         Catch ex As Exception
         End Try

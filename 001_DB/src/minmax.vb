@@ -717,8 +717,10 @@ Public Module MinMax
             ' VB's / divides in floating point, so archiveInterval / 280 is not truncated. With
             ' archiveInterval 5, a stored sum of 2.0 and UV 1.0 give 3.0 × 5 / 280 ≈ 0.054.
             SondeJour(19).ValSonde = (CType(Reader(16), Single) + CType(DataRecord.UV, Single)) * (DataRecord.archiveInterval / 280)
+            Reader.Close()
 
         Catch ex As Exception
+            Reader.Close()
             log("calc_avg " + CType(DataRecord.recdateTZ, String) + " " + CType(CurrentMinMax.Tstamp, String) + " " + ex.ToString)
         End Try
         Return True

@@ -110,6 +110,7 @@ Public Class XNETDll
             Exit Sub
         Else
             DB.WeatherDatabase.TestTS1()
+            If DB.WeatherDatabase.retry Then formexe.Attente_DB()
             DB.WeatherDatabase.getTS1()
 
             DB.WeatherDatabase.LastDBTstamp = DB.WeatherDatabase.TstampInit
