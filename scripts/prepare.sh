@@ -21,6 +21,10 @@ if [ ! -f "$root/stubs/build/libshell32.so" ] || [ "$root/stubs/win32.c" -nt "$r
     gcc -shared -fPIC -O2 -o "$root/stubs/build/libshell32.so" "$root/stubs/win32.c"
 fi
 $sudo "$root/stubs/odbc-drivers.sh"
+# Debian inscrit le pilote MariaDB avec Threading=0 : unixODBC ne sérialise pas les appels, et le
+# fil du ramasse-miettes, qui libère les commandes abandonnées, parle alors sur une connexion en
+# même temps que le programme ; le serveur la coupe. Threading=3 sérialise tous les appels.
+$sudo sed -i 's/^Threading=0$/Threading=3/' /etc/odbcinst.ini
 
 # MariaDB sur localhost seulement, avec le sql_mode du code (voir README)
 if ! mysqladmin ping >/dev/null 2>&1; then
@@ -38,4 +42,7 @@ CREATE DATABASE IF NOT EXISTS meteo;
 CREATE DATABASE IF NOT EXISTS meteo_tests;
 CREATE USER IF NOT EXISTS 'meteo'@'localhost' IDENTIFIED BY 'meteo';
 GRANT ALL ON meteo.* TO 'meteo'@'localhost';
-GRANT ALL ON meteo_tests.* TO 'meteo'@'localhost';"
+GRANT ALL ON meteo_tests.* TO 'meteo'@'localhost';
+CREATE USER IF NOT EXISTS 'meteo_tests'@'localhost' IDENTIFIED BY 'meteo_tests';
+GRANT ALL ON meteo_tests.* TO 'meteo_tests'@'localhost';
+GRANT CREATE USER ON *.* TO 'meteo_tests'@'localhost';"
