@@ -8,4 +8,7 @@ if [ -z "$DISPLAY" ]; then
     Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
     export DISPLAY=:99
     sleep 1
+    # gestionnaire de fenêtres (réduire une fenêtre) et zone de notification (icône du programme)
+    openbox >/dev/null 2>&1 &
+    trayer --edge bottom --align right --widthtype request >/dev/null 2>&1 &
 fi

@@ -7,7 +7,7 @@ sudo=""
 [ "$(id -u)" = 0 ] || sudo=sudo
 
 manque=""
-for p in mono-complete mariadb-server mariadb-client odbc-mariadb unixodbc xvfb xdotool imagemagick gcc trayer x11-utils; do
+for p in mono-complete mariadb-server mariadb-client odbc-mariadb unixodbc xvfb xdotool imagemagick gcc trayer openbox x11-utils; do
     dpkg -s "$p" >/dev/null 2>&1 || manque="$manque $p"
 done
 if [ -n "$manque" ]; then

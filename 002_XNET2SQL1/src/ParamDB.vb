@@ -269,11 +269,17 @@ Public Class ParamDB
     End Sub
 
     Private Sub CoeffVit_TextChanged(sender As Object, e As EventArgs) Handles CoeffVit.TextChanged
-        I_CoeffVit = Me.CoeffVit.Text.ToString
+        Try
+            I_CoeffVit = Me.CoeffVit.Text.ToString
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub CoeffPluie_TextChanged(sender As Object, e As EventArgs) Handles CoeffPluie.TextChanged
-        I_CoeffPluie = Me.CoeffPluie.Text.ToString
+        Try
+            I_CoeffPluie = Me.CoeffPluie.Text.ToString
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub CoeffDir_ValueChanged(sender As Object, e As EventArgs) Handles CoeffDir.ValueChanged

@@ -191,7 +191,7 @@ Friend Class formexe
 
     ''' <summary>
     ''' Writes in the order Lit_Ini reads: version, data file, auto flag, altitude, heat trigger,
-    ''' cool trigger, WL flag.
+    ''' cool trigger, WL flag, I_Out.
     ''' </summary>
     Private Sub sauve_ini()
 
@@ -216,6 +216,7 @@ Friend Class formexe
         PrintLine(1, DB.WeatherDatabase.TriggerHeat)
         PrintLine(1, DB.WeatherDatabase.TriggerCool)
         PrintLine(1, I_WL)
+        PrintLine(1, DB.WeatherDatabase.I_Out)
 
         FileClose(1)
 
