@@ -20,6 +20,7 @@ mkdir -p "$root/stubs/build"
 if [ ! -f "$root/stubs/build/libshell32.so" ] || [ "$root/stubs/win32.c" -nt "$root/stubs/build/libshell32.so" ]; then
     gcc -shared -fPIC -O2 -o "$root/stubs/build/libshell32.so" "$root/stubs/win32.c"
 fi
+ln -sf libshell32.so "$root/stubs/build/libkernel32.so"
 $sudo "$root/stubs/odbc-drivers.sh"
 # Debian inscrit le pilote MariaDB avec Threading=0 : unixODBC ne sérialise pas les appels, et le
 # fil du ramasse-miettes, qui libère les commandes abandonnées, parle alors sur une connexion en

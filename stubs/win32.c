@@ -1,7 +1,7 @@
 /* STAND-IN for the Windows DLL functions that the program declares, for Mono on Linux.
- * Built as libshell32.so: Mono finds "shell32" under that name on LD_LIBRARY_PATH, and the
- * kernel32 functions are found when the library is loaded with LD_PRELOAD, because Mono maps
- * "kernel32" to its own internal table (see ../README.md). */
+ * Built as libshell32.so, with libkernel32.so beside it: Mono finds "shell32" and "kernel32"
+ * under those names on LD_LIBRARY_PATH, while "kernel32.dll", which Mono maps to its own
+ * internal table, is found when the library is loaded with LD_PRELOAD (see ../README.md). */
 #include <string.h>
 #include <time.h>
 #include <unistd.h>

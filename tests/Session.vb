@@ -27,7 +27,9 @@ Module Session
                                   Catch ex As Exception
                                       erreur = ex
                                   Finally
-                                      ' ses minuteries ne doivent pas gêner le test suivant
+                                      ' les fenêtres du fil sont fermées ici : ni leurs minuteries ni leurs
+                                      ' finaliseurs, à la sortie, ne doivent gêner la suite
+                                      Global.XNET2SQL1.My.MyProject.Forms.ParamDB = Nothing
                                       Global.XNET2SQL1.My.MyProject.Forms.formexe = Nothing
                                   End Try
                               End Sub)
@@ -41,21 +43,24 @@ Module Session
     ''' Écrit le fichier d'historique, les réglages DB de l'instance 1 et l'INI, vide les tables,
     ''' puis ouvre la fenêtre principale et attend la lecture des réglages (TX, 1 s).
     ''' </summary>
-    Public Function Demarre(table As String, lignes As IEnumerable(Of String)) As formexe
+    Public Function Demarre(table As String, lignes As IEnumerable(Of String), Optional ini As String() = Nothing) As formexe
         Directory.CreateDirectory(Dossier)
         Dim csv As String = Path.Combine(Dossier, table & ".csv")
         File.WriteAllText(csv, "Date;Heure;P;Pmer;Ti;Hi;x;T;H;Ros;x;Dir;Raf;Vent;x;Pluie;PluieJ;x;Nuages;Chaleur;Rad;UV;T1;H1;T2;H2;T3;H3" & vbCrLf)
         Ajoute(csv, lignes)
         METEO_INI = Path.Combine(Dossier, table & ".ini")
         METEO_DB1 = Path.Combine(Dossier, table & "_DB1.ini")
+        METEO_DB2 = Path.Combine(Dossier, table & "_DB2.ini")
         METEO_LOG1 = Path.Combine(Dossier, table & ".log")
+        METEO_LOG2 = Path.Combine(Dossier, table & "_2.log")
         METEO_COPY1 = Path.Combine(Dossier, table & "_copie.csv")
+        METEO_COPY2 = Path.Combine(Dossier, table & "_copie2.csv")
         I_Instance1 = True
         Check_Instance()
         File.Delete(METEO_LOG1)
         File.WriteAllLines(METEO_DB1, {I_VERSION, "localhost", "3306", "MariaDB Unicode", "meteo_tests", "meteo_tests",
                                        "meteo_tests", table, "1", "1", "0", "35", "48,85", "2,35", "True"})
-        File.WriteAllLines(METEO_INI, {I_VERSION, csv, "0", "35", "18", "22", "False", "False"})
+        File.WriteAllLines(METEO_INI, If(ini, {I_VERSION, csv, "0", "35", "18", "22", "False", "False"}))
         Execute("drop table if exists " & table & ", alldata" & table & ", minimaxi" & table & ", sun" & table)
 
         ' Ce que le programme a au démarrage : pas de connexion, rien de lu
@@ -74,6 +79,38 @@ Module Session
         Attend(1500)
         Return fenetre
     End Function
+
+    ''' <summary>
+    ''' Lance l'action, qui ouvre une boîte de message modale ; la boîte est fermée dès qu'elle
+    ''' s'affiche et son texte est rendu.
+    ''' </summary>
+    Public Function TexteDeLaBoite(action As Action) As String
+        Dim texte As String = Nothing
+        Dim minuterie As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler minuterie.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    Dim champ = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    If champ IsNot Nothing Then
+                        texte = CStr(champ.GetValue(f))
+                        minuterie.Stop()
+                        f.Close()
+                        Exit For
+                    End If
+                Next
+            End Sub
+        minuterie.Start()
+        action()
+        minuterie.Stop()
+        Return texte
+    End Function
+
+    ''' <summary>
+    ''' sauve_ini de formexe, comme Quitte et le choix du fichier l'appellent.
+    ''' </summary>
+    Public Sub SauveIni(fenetre As formexe)
+        GetType(formexe).GetMethod("sauve_ini", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fenetre, Nothing)
+    End Sub
 
     Public Function Fichier() As String
         Return DB.WeatherDatabase.I_fichier
