@@ -93,7 +93,6 @@ Public Class Chargement
             End Sub)
     End Sub
 
-
     <Fact>
     Public Sub Arreter_met_fin_aux_passages()
         SurUnFil(

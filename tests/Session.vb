@@ -164,7 +164,7 @@ Module Session
     Public Sub Execute(sql As String)
         Using c As New OdbcConnection(Connexion)
             c.Open()
-            Dim unused = New OdbcCommand(sql, c).ExecuteNonQuery()
+            Call New OdbcCommand(sql, c).ExecuteNonQuery()
         End Using
     End Sub
 
