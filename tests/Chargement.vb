@@ -128,6 +128,10 @@ Public Class Chargement
                 fenetre.DémarrerToolStripMenuItem.PerformClick()
                 fenetre.Timer3.Interval = 200
 
+                ' Connexion ouverte : vert
+                Attend(600)
+                Assert.True(Vert(fenetre))
+
                 ' Une connexion fermée est rouverte : vert
                 DB.WeatherDatabase.DéConnexion_DB()
                 Attend(600)

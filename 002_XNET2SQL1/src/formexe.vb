@@ -727,8 +727,8 @@ Friend Class formexe
     End Sub
 
     ''' <summary>
-    ''' Reconnects only when the connection is closed. The LED shows the result of that attempt and
-    ''' is left unchanged while the connection stays open.
+    ''' Reconnects only when the connection is closed. The LED shows the result of that attempt, and
+    ''' turns green while the connection stays open.
     ''' </summary>
     Private Sub test_db()
         If DB.WeatherDatabase.MainConnection.State = ConnectionState.Closed Then
@@ -739,6 +739,7 @@ Friend Class formexe
                 StatusLed.Image = My.Resources.led_vert
             End If
         Else
+            StatusLed.Image = My.Resources.led_vert
         End If
     End Sub
     'pendant le défilement
