@@ -19,6 +19,9 @@ Public Class Parametres
                 Dim fenetre As formexe = Demarre("essai_param", {})
                 Dim boite As ParamDB = Dialogue()
                 Assert.Contains("MariaDB Unicode", boite.driver.Items.Cast(Of Object).Select(Function(p) p.ToString()))
+                ' Load revient à chaque ShowDialog : chaque pilote reste listé une fois
+                boite.ParamDB_Load(boite, EventArgs.Empty)
+                Assert.Equal(boite.driver.Items.Count, boite.driver.Items.Cast(Of Object).Distinct().Count())
                 Assert.Equal("localhost", boite.host.Text)
                 Assert.Equal("meteo_tests", boite.user.Text)
                 Assert.Equal("essai_param", boite.table.Text)

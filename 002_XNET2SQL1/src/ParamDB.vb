@@ -263,6 +263,7 @@ Public Class ParamDB
         Dim results As IList = Nothing
         key = "SOFTWARE\ODBC\ODBCINST.INI\ODBC Drivers"
         results = Registry.LocalMachine.OpenSubKey(key).GetValueNames()
+        driver.Items.Clear()
         For Each res As String In results
             driver.Items.Add(res)
         Next
