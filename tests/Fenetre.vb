@@ -217,6 +217,7 @@ Public Class Fenetre
                 Assert.False(I_Instance1)
                 Assert.Equal(METEO_DB2, mon_fichierDB)
                 Assert.Equal(METEO_LOG2, mon_fichierLOG)
+                Assert.Equal(METEO_LOG2, DB.WeatherDatabase.METEO_LOG)
                 Assert.Equal(METEO_COPY2, mon_fichierCOPY)
                 Assert.Equal("essai_instance2", DB.WeatherDatabase.I_table)
 

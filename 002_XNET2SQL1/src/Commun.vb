@@ -45,7 +45,8 @@ Module Commun
     End Function
 
     ''' <summary>
-    ''' Choisit les fichiers DB, log et copie de l'instance donnée par I_Instance1.
+    ''' Choisit les fichiers DB, log et copie de l'instance donnée par I_Instance1, et passe le log
+    ''' à la bibliothèque.
     ''' </summary>
     Public Sub Check_Instance()
         If I_Instance1 Then
@@ -57,6 +58,7 @@ Module Commun
             mon_fichierLOG = METEO_LOG2
             mon_fichierCOPY = METEO_COPY2
         End If
+        DB.WeatherDatabase.METEO_LOG = mon_fichierLOG
     End Sub
 
     ' Icône de la zone de notification
