@@ -92,40 +92,46 @@ Public Class Fenetre
 
     ''' <summary>
     ''' End met fin au processus : le programme tourne ici dans un processus à lui, dans son
-    ''' propre dossier, et Quitte est cliqué avec xdotool.
+    ''' propre dossier, et Quitte est cliqué avec xdotool. Rend le processus lancé.
     ''' </summary>
-    <Fact>
-    Public Sub Quitte_enregistre_l_ini_et_termine()
-        Dim programme As String = Path.Combine(Dossier, "programme")
-        Directory.CreateDirectory(programme)
+    Private Shared Function LanceEtQuitte(programme As String) As Process
         Dim source As String = AppDomain.CurrentDomain.BaseDirectory
         For Each f As String In Directory.GetFiles(source, "*.dll").Concat(Directory.GetFiles(source, "XNET2SQL1.exe*"))
             File.Copy(f, Path.Combine(programme, Path.GetFileName(f)), True)
         Next
         File.WriteAllLines(Path.Combine(programme, "XNET2SQL1_DB1.ini"), {I_VERSION, "localhost", "3306", "MariaDB Unicode", "meteo_tests", "meteo_tests",
                                                                         "meteo_tests", "essai_quitte", "1", "1", "0", "35", "48,85", "2,35", "True"})
+
+        Dim processus As Process = Process.Start(New ProcessStartInfo("mono", "XNET2SQL1.exe") With {
+            .WorkingDirectory = programme, .UseShellExecute = False})
+        Dim id As String = ""
+        Dim fin As Date = Now.AddSeconds(30)
+        Do While id = "" And Now < fin
+            Threading.Thread.Sleep(500)
+            id = Xdotool("search --onlyvisible --name ^Xnet2SQL$").Trim().Split(ChrW(10)).Last()
+        Loop
+        Assert.NotEqual("", id)
+        Threading.Thread.Sleep(2000)
+        Xdotool("mousemove --window " & id & " 38 12")
+        Threading.Thread.Sleep(300)
+        Xdotool("mousemove --window " & id & " 40 12")
+        Threading.Thread.Sleep(300)
+        Xdotool("click 1")
+        Return processus
+    End Function
+
+    <Fact>
+    Public Sub Quitte_enregistre_l_ini_et_termine()
+        Dim programme As String = Path.Combine(Dossier, "programme")
+        Directory.CreateDirectory(programme)
         Dim ini As String = Path.Combine(programme, "XNET2SQL1.ini")
         Dim csv As String = Path.Combine(programme, "histo.csv")
         File.WriteAllText(csv, "")
         File.WriteAllLines(ini, {I_VERSION, csv, "0", "35", "18", "22", "False", "False"})
         File.SetLastWriteTime(ini, #1/1/2020#)
 
-        Dim processus As Process = Process.Start(New ProcessStartInfo("mono", "XNET2SQL1.exe") With {
-            .WorkingDirectory = programme, .UseShellExecute = False})
+        Dim processus As Process = LanceEtQuitte(programme)
         Try
-            Dim id As String = ""
-            Dim fin As Date = Now.AddSeconds(30)
-            Do While id = "" And Now < fin
-                Threading.Thread.Sleep(500)
-                id = Xdotool("search --onlyvisible --name ^Xnet2SQL$").Trim().Split(ChrW(10)).Last()
-            Loop
-            Assert.NotEqual("", id)
-            Threading.Thread.Sleep(2000)
-            Xdotool("mousemove --window " & id & " 38 12")
-            Threading.Thread.Sleep(300)
-            Xdotool("mousemove --window " & id & " 40 12")
-            Threading.Thread.Sleep(300)
-            Xdotool("click 1")
             Assert.True(processus.WaitForExit(20000))
         Finally
             If Not processus.HasExited Then processus.Kill()
@@ -134,6 +140,31 @@ Public Class Fenetre
         Assert.True(File.GetLastWriteTime(ini) > #1/1/2020#)
         Assert.Equal(8, lignes.Length)
         Assert.Equal("True", lignes(7).Trim())
+    End Sub
+
+    ''' <summary>
+    ''' Un dossier à la place de l'INI : il ne peut pas être écrit. Le message vient une fois, puis
+    ''' le programme se termine.
+    ''' </summary>
+    <Fact>
+    Public Sub Quitte_sans_pouvoir_ecrire_l_ini_previent_puis_termine()
+        Dim programme As String = Path.Combine(Dossier, "programme_ini")
+        Directory.CreateDirectory(Path.Combine(programme, "XNET2SQL1.ini"))
+
+        Dim processus As Process = LanceEtQuitte(programme)
+        Try
+            Dim boite As String = ""
+            Dim fin As Date = Now.AddSeconds(10)
+            Do While boite = "" And Now < fin
+                Threading.Thread.Sleep(500)
+                boite = Xdotool("search --onlyvisible --name ^Erreur$").Trim()
+            Loop
+            Assert.NotEqual("", boite)
+            Xdotool("key --window " & boite.Split(ChrW(10)).Last() & " Return")
+            Assert.True(processus.WaitForExit(10000))
+        Finally
+            If Not processus.HasExited Then processus.Kill()
+        End Try
     End Sub
 
     Private Shared Function Xdotool(arguments As String) As String

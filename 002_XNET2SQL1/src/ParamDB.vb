@@ -51,7 +51,7 @@ Public Class ParamDB
 
 
         Try
-            I_Altitude = CInt(Altitude.Text)
+            I_Altitude = CSng(Altitude.Text.Replace(".", ","))
         Catch ex
         End Try
 

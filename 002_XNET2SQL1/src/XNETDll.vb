@@ -188,8 +188,9 @@ Public Class XNETDll
                 last = UBound(Tableau)
                 Sens = Tableau(last - 1)
                 dLast = Split(Sens, Champ)
-                ' Field 0 is YYYYMMDD and field 1 is HHMMSS, and its first four digits are read as
-                ' hours and minutes.
+                ' Field 0 is YYYYMMDD and field 1 is HHMMSS, padded as in the loop below, and its
+                ' first four digits are read as hours and minutes.
+                dLast(1) = (1000000 + CInt(dLast(1))).ToString.Substring(1, 6)
                 dDATE = New DateTime(dLast(0).Trim().Substring(0, 4), dLast(0).Substring(4, 2), dLast(0).Substring(6, 2), dLast(1).Substring(0, 2), dLast(1).Substring(2, 2), 0)
                 MyTimeZ = TimeZone.CurrentTimeZone
                 tz = MyTimeZ.GetUtcOffset(dDATE)
@@ -220,8 +221,7 @@ Public Class XNETDll
                         Sens = Tableau(Sen)
                         Dim dd() As String = Split(Sens, Champ)
                         ' Each line needs at least 28 fields. A shorter line throws
-                        ' IndexOutOfRangeException, which the inner Catch does not handle, so the
-                        ' outer Catch ends the rest of the pass.
+                        ' IndexOutOfRangeException, and the last Catch below skips it.
                         For I = 0 To 27
 
                             If dd(I) = "N/A" Or dd(I) = "" Then dd(I) = "0"
@@ -320,9 +320,9 @@ Public Class XNETDll
                                         DataRecord.ch3humidity = dd(27)
 
                                     Catch ex As Exception
-                                        ' A field that fails to convert ends the whole pass, and
-                                        ' this record is not stored.
-                                        Exit Sub
+                                        ' A field that fails to convert skips this record, and
+                                        ' the pass goes on with the next one.
+                                        Continue For
                                     End Try
 
 
@@ -363,7 +363,8 @@ Public Class XNETDll
                             Exit Sub
                         End If
 
-
+                    Catch ex As Exception
+                        ' ligne illisible : ignorée, on passe à la suivante
                     End Try
 
                 Next

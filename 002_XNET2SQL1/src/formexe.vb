@@ -206,7 +206,8 @@ Friend Class formexe
         Catch myException
             FileClose(1)
             retour = MsgBox("Enregistrement INI", vbCritical, "Erreur")
-            quitte_prog()
+            Application.Exit()
+            End
         End Try
 
         PrintLine(1, I_VERSION)
@@ -394,6 +395,7 @@ Friend Class formexe
             ' readers.
             FileOpen(2, mon_fichierLOG, OpenMode.Append)
         Catch myException
+            Exit Sub
         End Try
         PrintLine(2, Ligne)
         FileClose(2)
@@ -524,7 +526,7 @@ Friend Class formexe
     Private Sub AProposToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AProposToolStripMenuItem.Click
         ' About Box
         Dim str As String = "Application: " + My.Application.Info.AssemblyName.ToString() + vbCrLf
-        str += "Version: " + My.Application.Deployment.CurrentVersion.ToString() + vbCrLf
+        str += "Version: " + If(My.Application.IsNetworkDeployed, My.Application.Deployment.CurrentVersion, My.Application.Info.Version).ToString() + vbCrLf
         str += "Path: " + Application.StartupPath.ToString() + vbCrLf
         str += "Company: " + Application.CompanyName + vbCrLf
         str += "Product: " + Application.ProductName + vbCrLf
@@ -671,9 +673,9 @@ Friend Class formexe
                 continu = True
             Else
                 ' on sort, la retentative SQL est stoppée dans db.trait
+                DBwait.Close()
                 Diagnostics.Process.GetCurrentProcess().Kill()
             End If
-            DBwait.Close()
         Loop
         DB.WeatherDatabase.retry = False
 
