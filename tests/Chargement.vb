@@ -19,7 +19,7 @@ Public Class Chargement
         Return {
             Ligne(Jour1.AddHours(4), 8, 70, 0, 1, 0.2, 0.2, 0),
             Ligne(Jour1.AddHours(7), 0, 80, 90, 20 / 3.6, 0.4, 0.6, 100),
-            Ligne(Jour1.AddHours(10), 20, 50, 90, 2, 0, 0.6, 500),
+            Ligne(Jour1.AddHours(10), 20, 50, 90, 2, 0, 0.6, 500).Replace(";21.0;55;", ";30.0;60;"),
             Ligne(Jour1.AddHours(13), 25, 40, 180, 3, 0, 0.6, 800),
             Ligne(Jour1.AddHours(16), 22, 45, 90, 2, 0, 0.6, 300),
             Ligne(Jour1.AddHours(19), 15, 60, 270, 1, 0, 0.6, 50),
@@ -41,6 +41,8 @@ Public Class Chargement
             Sub()
                 Dim fenetre As formexe = Demarre("essai", DeuxJours())
                 fenetre.DémarrerToolStripMenuItem.PerformClick()
+                Assert.True(WeatherDatabase.TestTS1())
+                Assert.Equal(CULng(Valeur("select recdatetz from essai order by tstamp desc limit 1")), WeatherDatabase.RecdateTZInit)
 
                 Assert.Equal(4, Nombre("select count(*) from information_schema.tables where table_schema='meteo_tests' and table_name in ('essai','alldataessai','minimaxiessai','sunessai')"))
                 Assert.Equal(12, Nombre("select count(distinct tstamp) from essai"))
@@ -51,7 +53,9 @@ Public Class Chargement
                 Assert.Equal(9.3, CDbl(Valeur("select dewpoint from essai where outdoortemperature = 20")), 1)
                 Assert.Equal(-5.2, CDbl(Valeur("select windchill from essai where outdoortemperature = 0")), 1)
                 Assert.Equal(20 / 12, CDbl(Valeur("select windrun from essai where outdoortemperature = 0")), 2)
-                Assert.Equal((18 - 8) / 10 / 24, CDbl(Valeur("select degdaysheating from essai where outdoortemperature = 8")), 3)
+                Assert.Equal((18 - 8) * 10 / 60 / 24, CDbl(Valeur("select degdaysheating from essai where outdoortemperature = 8")), 3)
+                ' Humidex intérieur (30 °C, 60 %) avec le point de rosée intérieur
+                Assert.Equal(38.8, CDbl(Valeur("select indoorheatindex from essai where outdoortemperature = 20")), 1)
                 Assert.Equal(1.2, CDbl(Valeur("select max(rain_total) from essai")), 1)
                 Assert.Equal(0.6, CDbl(Valeur("select rain_daily from essai where outdoortemperature = 10")), 1)
 
@@ -90,6 +94,34 @@ Public Class Chargement
                 Assert.Equal(14, Nombre("select count(*) from alldataessai"))
                 Assert.Equal(2, Nombre("select count(*) from sunessai"))
                 fenetre.ArrêterToolStripMenuItem.PerformClick()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Heures d'avant 10 h sans zéro de tête (la dernière ligne aussi), une ligne trop courte, un
+    ''' champ illisible, une humidité négative : les bonnes lignes sont enregistrées. Une insertion
+    ''' refusée par la base est annulée, et la ligne suivante enregistrée.
+    ''' </summary>
+    <Fact>
+    Public Sub Lignes_illisibles_ou_refusees_sautees()
+        SurUnFil(
+            Sub()
+                Dim fenetre As formexe = Demarre("essai_illisibles", {
+                    Ligne(Jour1.AddHours(9), 15, 60, 0, 1).Replace(";090000;", ";90000;"),
+                    "20240620;91000;1003.5;1016.2;21.0",
+                    Ligne(Jour1.AddMinutes(9 * 60 + 20), 15, 60, 0, 1).Replace(";15;60;", ";abc;60;"),
+                    Ligne(Jour1.AddMinutes(9 * 60 + 25), 15, -1, 0, 1),
+                    Ligne(Jour1.AddMinutes(9 * 60 + 30), 16, 60, 0, 1).Replace(";093000;", ";93000;")})
+                fenetre.DémarrerToolStripMenuItem.PerformClick()
+                Assert.Equal(2, Nombre("select count(*) from essai_illisibles"))
+
+                WeatherDatabase.DataRecord = XNETDll.DataRecord
+                WeatherDatabase.LastDBTstamp = 0
+                Assert.False(WeatherDatabase.scharge_DB())
+                Ajoute(Fichier(), {Ligne(Jour1.AddMinutes(9 * 60 + 40), 17, 60, 0, 1)})
+                XNETDll.Lit_Fichier()
+                fenetre.ArrêterToolStripMenuItem.PerformClick()
+                Assert.Equal(3, Nombre("select count(*) from essai_illisibles"))
             End Sub)
     End Sub
 

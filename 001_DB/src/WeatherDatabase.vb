@@ -204,7 +204,6 @@ Public Class WeatherDatabase
         If SecondaryConnection.State = ConnectionState.Closed Then If Not Connexion_DB1() Then Return False
 
         insert_OK = False
-        prepare_inserts()
 
         ' Records not newer than LastDBTstamp, with a NaN outside temperature, or with a negative
         ' outside humidity are not stored. Returning True reports them as handled rather than
@@ -218,6 +217,7 @@ Public Class WeatherDatabase
         If DataRecord.outsideHum < 0 Then
             Return True
         End If
+        prepare_inserts()
         Try
             Insert = "INSERT INTO " & I_table & " " &
                      "(Tstamp,recdateUTC,recdateTZ,archiveInterval,winddir,windspeed,windgust,indoorhumidity,outdoorhumidity,indoortemperature,outdoortemperature,hioutdoortemperature,lowoutdoortemperature,barometricpressure," &
@@ -308,15 +308,15 @@ Public Class WeatherDatabase
             ' as the result of the main insert.
             scharge_DB = True
 
-        Catch ex As SqlException
+        Catch ex As OdbcException
             Dim err As New System.Text.StringBuilder
             For i = 0 To ex.Errors.Count - 1
                 err.Append("Index #" & i.ToString() & ControlChars.NewLine _
                     & "Message: " & ex.Errors(i).Message _
                     & ControlChars.NewLine & "LineNumber: " _
-                    & ex.Errors(i).LineNumber & ControlChars.NewLine _
+                    & ex.Errors(i).ToString & ControlChars.NewLine _
                     & "Source: " & ex.Errors(i).Source & ControlChars.NewLine _
-                    & "Procedure: " & ex.Errors(i).Procedure _
+                    & "Procedure: " & ex.Errors(i).ToString _
                     & ControlChars.NewLine & "Erreur à l'insertion " & DataRecord.packedTime & " " & DataRecord.recdateTZ.ToString() _
                     & "  err" & Chr(13) & Insert & Chr(13) & ex.ToString())
             Next
@@ -388,14 +388,15 @@ Public Class WeatherDatabase
         End If
         prepare_inserts()
 
-        ' This is a third transaction for the wind sector counts and min/max. finish_inserts is
-        ' reached only when both steps return True; insert_OK is True at this point, so that call
-        ' commits.
+        ' This is a third transaction for the wind sector counts and min/max. It commits when both
+        ' steps return True and is rolled back otherwise.
+        insert_OK = False
         If update_sunwind(DataRecord.windDirection, DataRecord.packedTime) Then
             If MinMax.UpdateMinMax() Then
-                finish_inserts(insert_OK)
+                insert_OK = True
             End If
         End If
+        finish_inserts(insert_OK)
         ' _DATARECORD is a Structure, so this copies its fields; its array fields still refer to
         ' the same arrays as DataRecord.
         Old_datarecord = DataRecord
@@ -472,11 +473,7 @@ Public Class WeatherDatabase
             Return True
         Catch ex As OdbcException
             Dim err As New System.Text.StringBuilder
-            ' An OdbcException with this ErrorCode counts as success, so the surrounding
-            ' transaction can still commit. Any other is logged and gives False.
-            If ex.ErrorCode = (-2146232009) Then
-                Return True
-            End If
+            ' The error is logged and gives False, so the surrounding transaction is rolled back.
             For i As Integer = 0 To ex.Errors.Count - 1
                 err.Append("Index #" & i.ToString() & ControlChars.NewLine _
                     & "Message: " & ex.Errors(i).Message _
@@ -942,6 +939,7 @@ Public Class WeatherDatabase
 
         Catch ex As Exception
             Reponse = MsgBox("La table existe mais est sans doute vide" & vbCr & "Voulez-vous la détruire ?", vbYesNo, "Erreur")
+            If Reponse = vbNo Then Return False
             droptable = "drop table " & I_table & ";"
             Try
                 If I_drv.Substring(0, 2) = "My" Then
@@ -977,9 +975,6 @@ Public Class WeatherDatabase
 
                 End Try
 
-                cmd = New OdbcCommand(coupletable, MainConnection)
-                cmd.ExecuteNonQuery()
-
 
             Catch ex
                 Retour = "ff"
@@ -992,36 +987,27 @@ Public Class WeatherDatabase
                 End If
             End Try
 
-            droptable = "drop table minimaxi" & I_table & ";"
+            droptable = "drop table if exists minimaxi" & I_table & ";"
             Try
                 cmd = New OdbcCommand(droptable, MainConnection)
-                cmd.ExecuteNonQuery()
-
-                cmd = New OdbcCommand(coupletable, MainConnection)
                 cmd.ExecuteNonQuery()
             Catch exxx_a As Exception
                 NouvelleTable = False
                 Exit Function
             End Try
-            droptable = "drop table alldata" & I_table & " ;"
+            droptable = "drop table if exists alldata" & I_table & " ;"
 
             Try
                 cmd = New OdbcCommand(droptable, MainConnection)
-                cmd.ExecuteNonQuery()
-
-                cmd = New OdbcCommand(coupletable, MainConnection)
                 cmd.ExecuteNonQuery()
 
             Catch exxx_a As Exception
                 NouvelleTable = False
                 Exit Function
             End Try
-            droptable = "drop table sun" & I_table & ";"
+            droptable = "drop table if exists sun" & I_table & ";"
             Try
                 cmd = New OdbcCommand(droptable, MainConnection)
-                cmd.ExecuteNonQuery()
-
-                cmd = New OdbcCommand(coupletable, MainConnection)
                 cmd.ExecuteNonQuery()
 
             Catch exxx_a As Exception
@@ -1704,12 +1690,13 @@ Public Class WeatherDatabase
                 Return False
             End If
 
-            ' Matches the table name in any schema. When no row comes back, reading table_name
+            ' Matches the table name in schema I_db. When no row comes back, reading table_name
             ' throws and NouvelleTable creates the tables.
-            chaine = "SELECT TABLE_NAME FROM information_schema.TABLES WHERE table_name=?"
+            chaine = "SELECT TABLE_NAME FROM information_schema.TABLES WHERE table_name=? AND TABLE_SCHEMA=?"
 
             cmd = New OdbcCommand(chaine, MainConnection)
             cmd.Parameters.AddWithValue("@table", If(I_table, ""))
+            cmd.Parameters.AddWithValue("@schema", If(I_db, ""))
             Reader = cmd.ExecuteReader
             Try
 
@@ -1728,12 +1715,13 @@ Public Class WeatherDatabase
         Catch ex2
             Return NouvelleTable()
         End Try
+        Return True
     End Function
 
     ''' <summary>
-    ''' Loads the newest tstamp, then the running totals. With an empty table the NULL conversion
-    ''' throws, and TstampInit and RecdateTZInit keep their previous values. True is always
-    ''' returned.
+    ''' Loads the newest row's tstamp and recdatetz, then the running totals. With an empty table
+    ''' no row comes back, reading it throws, and TstampInit and RecdateTZInit keep their previous
+    ''' values. True is always returned.
     ''' </summary>
     Public Shared Function getTS1() As Boolean
 
@@ -1741,7 +1729,7 @@ Public Class WeatherDatabase
         Dim ex As Exception
         Try
 
-            chaine = "select max(tstamp) as tstamp,recdatetz from " & I_table & " ;"
+            chaine = "select tstamp,recdatetz from " & I_table & " order by tstamp desc limit 1 ;"
             cmd = New OdbcCommand(chaine, MainConnection)
             Reader = cmd.ExecuteReader
             Reader.Read()
@@ -1978,7 +1966,7 @@ Public Class WeatherDatabase
             End If
             DataRecord.inheatindex = DataRecord.insideTemp
             If DataRecord.insideTemp > 25 And DataRecord.insideHum > 40 Then
-                DataRecord.inheatindex = Humidex(DataRecord.insideTemp, DataRecord.prose)
+                DataRecord.inheatindex = Humidex(DataRecord.insideTemp, DataRecord.insidedewpoint)
             End If
             DataRecord.pressaltitude = PressAltitude(DataRecord.barometer)
             DataRecord.barometer3h = Baro3H()
@@ -1988,15 +1976,14 @@ Public Class WeatherDatabase
             DataRecord.degdaysheating = 0
             ''''''''calcul divers
             If DataRecord.outsideTemp < TriggerHeat Then
-                ' This is the degree-day share of one record: (threshold - temperature) /
-                ' archiveInterval / 24. With TriggerHeat 18, 8 degrees and archiveInterval 5, that
-                ' is 10 / 5 / 24 = 0.0833. An archiveInterval of 0 divides a Single by zero and
-                ' gives Infinity, which then enters every running total.
-                DataRecord.degdaysheating = (((TriggerHeat - DataRecord.outsideTemp) / DataRecord.archiveInterval) / 24)
+                ' This is the degree-day share of one record: (threshold - temperature) times the
+                ' archiveInterval minutes, / 60 / 24. With TriggerHeat 18, 8 degrees and
+                ' archiveInterval 5, that is 10 × 5 / 60 / 24 = 0.0347.
+                DataRecord.degdaysheating = (((TriggerHeat - DataRecord.outsideTemp) * DataRecord.archiveInterval / 60) / 24)
             End If
 
             If DataRecord.outsideTemp > TriggerCool Then
-                DataRecord.degdayscooling = ((DataRecord.outsideTemp - TriggerCool) / DataRecord.archiveInterval) / 24
+                DataRecord.degdayscooling = ((DataRecord.outsideTemp - TriggerCool) * DataRecord.archiveInterval / 60) / 24
             End If
             ' The run per record assumes nbRecPerHour records an hour: 18 an hour with 12 records
             ' gives 1.5 for this record.

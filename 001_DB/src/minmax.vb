@@ -69,9 +69,9 @@ Public Module MinMax
         ' packedTime is taken as seconds after the start of 1970. The DateTime built above has
         ' unspecified kind, which ToLocalTime treats as UTC, so RecDate is local wall-clock time.
         Dim RecDate As Date = dateTime.AddSeconds(DataRecord.packedTime).ToLocalTime()
-        RecDateString = RecDate.ToString("yyyyMMddHH")
+        RecDateString = RecDate.ToString("yyyyMMddHHmm")
         ' The digit string becomes a number that sorts in time order: four digits for the year,
-        ' then two each for month, day and hour.
+        ' then two each for month, day, hour and minute.
         Dim recordateTZ As ULong = CULng(RecDateString)
         SondeMin(i).ValSonde = Value
         SondeMin(i).Tstamp = DataRecord.packedTime
@@ -99,8 +99,7 @@ Public Module MinMax
         Dim dateTime As New DateTime(1970, 1, 1)
 
         Dim RecDate As Date = dateTime.AddSeconds(DataRecord.packedTime).ToLocalTime()
-        ' This gives twelve digits, year down to minute, whereas Init_Sonde stores the ten-digit
-        ' year-to-hour form. Both fit easily in a ULong.
+        ' This gives twelve digits, year down to minute, as Init_Sonde does.
         RecDateString = RecDate.ToString("yyyyMMddHHmm")
 
         Dim recordateTZ As ULong = CULng(RecDateString)
@@ -224,7 +223,8 @@ Public Module MinMax
                 cmd = New OdbcCommand(myval, MainConnection)
                 Reader = cmd.ExecuteReader
             Catch ex As Exception
-
+                log("recup_minmax" + vbCr + ex.ToString + vbCr)
+                Return False
             End Try
 
             ' A plain ReDim discards every value. Slots not filled from the row below, such as the
@@ -315,14 +315,11 @@ Public Module MinMax
                 SondeMin(11).ValSonde = Reader("soil1moisture_mini")
                 SondeMin(11).RecDateTZ = Reader("RecDatetz_soil1moisture_mini")
                 SondeMin(11).Tstamp = Reader("tstamp_soil1moisture_mini")
-                ' Converting to ULong rounds to a whole number before the result is stored as a
-                ' Single. A negative value throws OverflowException, which skips every assignment
-                ' after it.
-                SondeMax(11).ValSonde = CType(Reader("soil1moisture_maxi"), ULong)
+                SondeMax(11).ValSonde = Reader("soil1moisture_maxi")
                 SondeMax(11).RecDateTZ = Reader("RecDatetz_soil1moisture_maxi")
                 SondeMax(11).Tstamp = Reader("tstamp_soil1moisture_maxi")
 
-                SondeMin(12).ValSonde = CType(Reader("soil2moisture_mini"), ULong)
+                SondeMin(12).ValSonde = Reader("soil2moisture_mini")
                 SondeMin(12).RecDateTZ = Reader("RecDatetz_soil2moisture_mini")
                 SondeMin(12).Tstamp = Reader("tstamp_soil2moisture_mini")
                 SondeMax(12).ValSonde = Reader("soil2moisture_maxi")
@@ -339,10 +336,10 @@ Public Module MinMax
                 SondeMax(14).ValSonde = Reader("vent_maxi")
                 SondeMax(14).RecDateTZ = Reader("RecDatetz_vent_maxi")
                 SondeMax(14).Tstamp = Reader("tstamp_vent_maxi")
-                SondeMax(15).ValSonde = CType(Reader("gust_maxi"), ULong)
+                SondeMax(15).ValSonde = Reader("gust_maxi")
                 SondeMax(15).RecDateTZ = Reader("RecDatetz_gust_maxi")
                 SondeMax(15).Tstamp = Reader("tstamp_gust_maxi")
-                SondeMax(16).ValSonde = CType(Reader("uv_maxi"), ULong)
+                SondeMax(16).ValSonde = Reader("uv_maxi")
                 SondeMax(16).RecDateTZ = Reader("RecDatetz_uv_maxi")
                 SondeMax(16).Tstamp = Reader("tstamp_uv_maxi")
 
@@ -360,6 +357,7 @@ Public Module MinMax
 
                 Reader.Close()
             Catch ex As Exception
+                Reader.Close()
             End Try
             ' Get_MinMax sets CurrentMinMax from the stored rows. UpdateMinMax uses it as its row
             ' key and CalcAvg as its starting time.
@@ -369,7 +367,7 @@ Public Module MinMax
             log("recup_minmax" + vbCr + ex.ToString + vbCr)
         End Try
         ' True is returned even when the row could not be read. False comes only from a closed
-        ' connection or from Get_MinMax.
+        ' connection, a failed select or Get_MinMax.
         Return True
     End Function
 
@@ -405,10 +403,10 @@ Public Module MinMax
             traite_Sonde(DataRecord.prose, 6)
             traite_Sonde(DataRecord.sealevelpressure, 7)
             traite_Sonde(DataRecord.soil1temperature, 8)
-            traite_Sonde(DataRecord.soil1moisture, 9)
-            traite_Sonde(DataRecord.soil2temperature, 10)
-            traite_Sonde(DataRecord.soil2moisture, 11)
-            traite_Sonde(DataRecord.soil3temperature, 12)
+            traite_Sonde(DataRecord.soil1moisture, 11)
+            traite_Sonde(DataRecord.soil2temperature, 9)
+            traite_Sonde(DataRecord.soil2moisture, 12)
+            traite_Sonde(DataRecord.soil3temperature, 10)
             traite_Sonde(DataRecord.soil3moisture, 13)
             traite_Sonde(DataRecord.windSpeed, 14)
             traite_Sonde(DataRecord.hiWindSpeed, 15)
@@ -458,14 +456,14 @@ Public Module MinMax
         Try
             myCommand.CommandText = miniMaxiCall
             myCommand.ExecuteNonQuery()
-        Catch ex As SqlException
+        Catch ex As OdbcException
             Dim errorMessages As New Text.StringBuilder
             For i As Integer = 0 To ex.Errors.Count - 1
                 errorMessages.Append("Index #" & i.ToString() & vbCrLf &
                                          "Message: " & ex.Errors(i).Message & vbCrLf &
-                                         "LineNumber: " & ex.Errors(i).LineNumber & vbCrLf &
+                                         "LineNumber: " & ex.Errors(i).ToString & vbCrLf &
                                          "Source: " & ex.Errors(i).Source & vbCrLf &
-                                        "Procedure: " & ex.Errors(i).Procedure & vbCrLf)
+                                        "Procedure: " & ex.Errors(i).ToString & vbCrLf)
             Next
             log("Erreur SQL : minimaxi" + I_table + errorMessages.ToString)
             Return False
@@ -491,12 +489,12 @@ Public Module MinMax
         Init_Sonde(DataRecord.sealevelpressure, 7)
 
         Init_Sonde(DataRecord.soil1temperature, 8)
-        Init_Sonde(DataRecord.soil1moisture, 9)
+        Init_Sonde(DataRecord.soil1moisture, 11)
 
-        Init_Sonde(DataRecord.soil2temperature, 10)
-        Init_Sonde(DataRecord.soil2moisture, 11)
+        Init_Sonde(DataRecord.soil2temperature, 9)
+        Init_Sonde(DataRecord.soil2moisture, 12)
 
-        Init_Sonde(DataRecord.soil3temperature, 12)
+        Init_Sonde(DataRecord.soil3temperature, 10)
         Init_Sonde(DataRecord.soil3moisture, 13)
 
         Init_Sonde(DataRecord.windSpeed, 14)
@@ -641,9 +639,9 @@ Public Module MinMax
                 + WeatherDatabase.FormatOneDecimal(SondeMax(26).Tstamp) + "  ,recdateTZ_heat_maxi = " _
                 + WeatherDatabase.FormatOneDecimal(SondeMax(26).RecDateTZ) + " ,hithsw = " _
                 + WeatherDatabase.FormatOneDecimal(SondeMax(27).ValSonde) + " ,lowthsw = " _
-                + WeatherDatabase.FormatOneDecimal(SondeMax(28).ValSonde) + " ,hithw = " _
+                + WeatherDatabase.FormatOneDecimal(SondeMin(28).ValSonde) + " ,hithw = " _
                 + WeatherDatabase.FormatOneDecimal(SondeMax(29).ValSonde) + " ,lowthw = " _
-                + WeatherDatabase.FormatOneDecimal(SondeMax(30).ValSonde) + " ,UV_Dose_jour = " _
+                + WeatherDatabase.FormatOneDecimal(SondeMin(30).ValSonde) + " ,UV_Dose_jour = " _
                 + WeatherDatabase.FormatOneDecimal(SondeJour(19).ValSonde) + " ,SolarRad_Jour = " _
                 + WeatherDatabase.FormatOneDecimal(SondeAvg(17).ValSonde) + " ,ET_jour = " _
                 + WeatherDatabase.FormatFourDecimals(SondeJour(20).ValSonde) + " ,WindRun_Jour = " _
