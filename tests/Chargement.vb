@@ -125,6 +125,22 @@ Public Class Chargement
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Girouette décalée d'un secteur en arrière : le vent du nord devient NNO (337,5°).
+    ''' </summary>
+    <Fact>
+    Public Sub Coefficient_de_direction_negatif()
+        SurUnFil(
+            Sub()
+                Dim fenetre As formexe = Demarre("essai_direction", {Ligne(Jour1.AddHours(9), 15, 60, 0, 1), Ligne(Jour1.AddHours(10), 15, 60, 0, 1)})
+                I_CoeffDir = -1
+                fenetre.DémarrerToolStripMenuItem.PerformClick()
+                fenetre.ArrêterToolStripMenuItem.PerformClick()
+                Assert.Equal(2, Nombre("select count(*) from essai_direction where winddir = 337.5"))
+                Assert.Equal("NNO", Valeur("select vent_dom from sunessai_direction"))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub Arreter_met_fin_aux_passages()
         SurUnFil(

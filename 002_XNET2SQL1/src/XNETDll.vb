@@ -288,9 +288,9 @@ Public Class XNETDll
                                         ' The direction is rounded to a 22.5° sector, shifted by
                                         ' I_CoeffDir sectors, then wrapped. 350 gives 15.56, then
                                         ' 16 × 22.5 = 360, then 0. Math.Round rounds halves to
-                                        ' even, so 11.25° gives 0. A negative total stays negative
-                                        ' because Mod keeps the sign of the dividend.
-                                        DataRecord.windDirection = CSng((Math.Round(CSng(dd(11)) / 22.5, 0) * 22.5) + (I_CoeffDir * 22.5)) Mod 360
+                                        ' even, so 11.25° gives 0. A negative shift goes round
+                                        ' through 360: 0 with I_CoeffDir -1 gives 337.5.
+                                        DataRecord.windDirection = CSng((Math.Round(CSng(dd(11)) / 22.5, 0) * 22.5) + (I_CoeffDir * 22.5) + 360) Mod 360
                                         ' Multiplying by 3.6 turns m/s into km/h before
                                         ' calibration, so 5 m/s gives 18 km/h.
                                         DataRecord.hiWindSpeed = (CSng(dd(12)) * 3.6) * I_CoeffVit
