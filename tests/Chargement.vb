@@ -68,6 +68,7 @@ Public Class Chargement
                 Assert.Equal(CLng(Valeur("select tstamp from essai where outdoortemperature = 25")), CLng(minimaxi(0)(3)))
                 Assert.Equal(15.0, CDbl(minimaxi(0)(4)), 1)
                 Assert.Equal(0.6, CDbl(minimaxi(0)(5)), 1)
+                Assert.Equal(CDbl(Valeur("select sum(windrun) from essai where recdatetz < 202406210000")), CDbl(Valeur("select WindRun_Jour from minimaxiessai order by tstamp limit 1")), 1)
                 Assert.Equal(10.0, CDbl(minimaxi(1)(0)), 1)
                 Assert.Equal(21.0, CDbl(minimaxi(1)(2)), 1)
 

@@ -702,19 +702,18 @@ Public Module MinMax
             SondeAvg(7).ValSonde = Reader(7)
             SondeAvg(14).ValSonde = Reader(8)
             SondeAvg(15).ValSonde = Reader(9)
-            ' The current record's value is added to the stored sum: a stored windrun of 12.0 plus
-            ' 0.5 now gives 12.5.
-            SondeJour(25).ValSonde = CType(Reader(10), Single) + CType(DataRecord.windrun, Single)
+            ' The current record is already stored, so the sums below include it.
+            SondeJour(25).ValSonde = CType(Reader(10), Single)
             ' Reader(11) repeats the sum(instantrain) of Reader(0). Slot 21 gets that sum plus the
             ' current rain, while slot 18 gets it alone.
             SondeJour(21).ValSonde = CType(Reader(11), Single) + CType(DataRecord.rain, Single)
-            SondeJour(23).ValSonde = CType(Reader(12), Single) + CType(DataRecord.degdaysheating, Single)
-            SondeJour(24).ValSonde = CType(Reader(13), Single) + CType(DataRecord.degdayscooling, Single)
+            SondeJour(23).ValSonde = CType(Reader(12), Single)
+            SondeJour(24).ValSonde = CType(Reader(13), Single)
             SondeAvg(17).ValSonde = Reader(14)
-            SondeJour(20).ValSonde = CType(Reader(15), Single) + CType(DataRecord.ET, Single)
+            SondeJour(20).ValSonde = CType(Reader(15), Single)
             ' VB's / divides in floating point, so archiveInterval / 280 is not truncated. With
-            ' archiveInterval 5, a stored sum of 2.0 and UV 1.0 give 3.0 × 5 / 280 ≈ 0.054.
-            SondeJour(19).ValSonde = (CType(Reader(16), Single) + CType(DataRecord.UV, Single)) * (DataRecord.archiveInterval / 280)
+            ' archiveInterval 5, a stored sum of 3.0 gives 3.0 × 5 / 280 ≈ 0.054.
+            SondeJour(19).ValSonde = CType(Reader(16), Single) * (DataRecord.archiveInterval / 280)
             Reader.Close()
 
         Catch ex As Exception
