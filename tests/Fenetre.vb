@@ -87,6 +87,12 @@ Public Class Fenetre
                 Assert.False(fenetre.Cooling.Enabled)
                 Assert.Equal(CDec(DB.WeatherDatabase.F2C(65)), fenetre.Heating.Value)
                 Assert.Equal(DB.WeatherDatabase.F2C(65), DB.WeatherDatabase.TriggerCool)
+
+                ' Une altitude qui n'est pas un nombre est refusée, et l'INI garde la précédente
+                fenetre.Altitude.Text = "120 m"
+                Assert.Equal("Altitude non renseignée", TexteDeLaBoite(Sub() fenetre.DémarrerToolStripMenuItem.PerformClick()))
+                SauveIni(fenetre)
+                Assert.Equal(" 120 ", File.ReadAllLines(METEO_INI)(3))
             End Sub)
     End Sub
 

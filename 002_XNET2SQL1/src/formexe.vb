@@ -149,8 +149,8 @@ Friend Class formexe
 
         Dim retour As MsgBoxResult
 
-        ' Only an empty altitude is checked. Non-numeric text makes CSng throw.
-        If Altitude.Text = "" Then
+        ' An empty or non-numeric altitude is refused.
+        If Not IsNumeric(Altitude.Text) Then
             retour = MsgBox("Altitude non renseignée", vbCritical, "Erreur")
         Else
             DB.WeatherDatabase.Altitude = CSng(Altitude.Text)
@@ -198,7 +198,7 @@ Friend Class formexe
         Dim myException As System.Exception
         Dim retour As MsgBoxResult
 
-        DB.WeatherDatabase.Altitude = CSng(Altitude.Text)
+        If IsNumeric(Altitude.Text) Then DB.WeatherDatabase.Altitude = CSng(Altitude.Text)
         I_auto = CShort(AutomatiqueToolStripMenuItem.CheckState)
         I_WL = WL.Checked
         Try
