@@ -4,7 +4,7 @@ Imports DB
 Imports XNET2SQL1
 
 ''' <summary>
-''' Chargement > Démarrer et Arrêter, le voyant de la base et la base perdue (J4, J5, J13, J14).
+''' Chargement > Démarrer et Arrêter, le voyant de la base et la base perdue.
 ''' </summary>
 Public Class Chargement
 

@@ -3,7 +3,7 @@ Imports XNET2SQL1
 
 ''' <summary>
 ''' La fenêtre principale : démarrage, fichier, automatique, réglages, Quitte, zone de
-''' notification, journaux, A propos et instances (J1, J3, J6 à J12).
+''' notification, journaux, A propos et instances.
 ''' </summary>
 Public Class Fenetre
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports XNET2SQL1
 
 ''' <summary>
-''' Données > Base de données : la boîte ParamDB (J2).
+''' Données > Base de données : la boîte ParamDB.
 ''' </summary>
 Public Class Parametres
 
