@@ -271,14 +271,14 @@ Public Class ParamDB
 
     Private Sub CoeffVit_TextChanged(sender As Object, e As EventArgs) Handles CoeffVit.TextChanged
         Try
-            I_CoeffVit = Me.CoeffVit.Text.ToString
+            I_CoeffVit = Me.CoeffVit.Text
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub CoeffPluie_TextChanged(sender As Object, e As EventArgs) Handles CoeffPluie.TextChanged
         Try
-            I_CoeffPluie = Me.CoeffPluie.Text.ToString
+            I_CoeffPluie = Me.CoeffPluie.Text
         Catch ex As Exception
         End Try
     End Sub

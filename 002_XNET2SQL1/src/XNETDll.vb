@@ -164,12 +164,12 @@ Public Class XNETDll
                 Dim rainVa As Single
                 Dim minutesSinceLastPak As Long
                 Dim LastRecDate, RecDate, RecDateTZ As ULong
-                Dim tsLastPackar, tsNextPackar, JD As DateTime
+                Dim dateUTC, dateLocale, JD As DateTime
                 Dim tz As TimeSpan
                 Dim offset As Integer
                 Dim TstampTZ As ULong
-                Dim Sens As String
-                Dim Sen As Integer
+                Dim Ligne As String
+                Dim NumLigne As Integer
                 Dim ff As Integer
                 Dim dDATE As Date
                 Dim MyTimeZ As TimeZone
@@ -186,8 +186,8 @@ Public Class XNETDll
 
                 Dim last As Integer
                 last = UBound(Tableau)
-                Sens = Tableau(last - 1)
-                dLast = Split(Sens, Champ)
+                Ligne = Tableau(last - 1)
+                dLast = Split(Ligne, Champ)
                 ' Field 0 is YYYYMMDD and field 1 is HHMMSS, padded as in the loop below, and its
                 ' first four digits are read as hours and minutes.
                 dLast(1) = (1000000 + CInt(dLast(1))).ToString.Substring(1, 6)
@@ -198,10 +198,10 @@ Public Class XNETDll
                 LastRecDate = CULng((dLast(0) & dLast(1)).Substring(0, 12))
                 ' RecDate and packedTime follow the same convention as Dat2Ts. That keeps the
                 ' comparison with LastDBTstamp consistent.
-                RecDate = Dat2Ts(CULng(LastRecDate.ToString))
+                RecDate = Dat2Ts(LastRecDate.ToString)
                 ff = 0
                 If MyTimeZ.IsDaylightSavingTime(dDATE) Then ff = 3600
-                TstampTZ = Dat2Ts(CULng(LastRecDate.ToString)) + offset
+                TstampTZ = Dat2Ts(LastRecDate.ToString) + offset
                 RecDateTZ = CULng(DB.WeatherDatabase.Ts2Dat(TstampTZ))
 
                 ' if the last record is before the last packet date stamp of the DB, Leave.
@@ -212,14 +212,14 @@ Public Class XNETDll
 
                 ' LigneNr is saved when running goes false, so a later pass resumes at that row.
                 ' Rows already stored are then skipped by the TstampInit check.
-                For Sen = formexe.LigneNr To last - 1
+                For NumLigne = formexe.LigneNr To last - 1
 
                     DataRecord = New DB.WeatherDatabase._DATARECORD
 
                     Try
 
-                        Sens = Tableau(Sen)
-                        Dim dd() As String = Split(Sens, Champ)
+                        Ligne = Tableau(NumLigne)
+                        Dim dd() As String = Split(Ligne, Champ)
                         ' Each line needs at least 28 fields. A shorter line throws
                         ' IndexOutOfRangeException, and the last Catch below skips it.
                         For I = 0 To 27
@@ -236,7 +236,7 @@ Public Class XNETDll
                         dd(0) = dd(0).Substring(Math.Max(dd(0).Length, 8) - 8)
                         dd(1) = (1000000 + CInt(dd(1))).ToString.Substring(1, 6)
                         DataRecord.recdate = CULng((dd(0) & dd(1)).Substring(0, 12))
-                        DataRecord.packedTime = Dat2Ts(CULng(DataRecord.recdate.ToString))
+                        DataRecord.packedTime = Dat2Ts(DataRecord.recdate.ToString)
 
                         ' Case 1 : We have a gap in data. weather station was turnedoff,linkusb disconnected..
 
@@ -246,9 +246,9 @@ Public Class XNETDll
                             JD = #1/1/1970#
                             ' packedTime holds local wall time counted as UTC, so ToLocalTime
                             ' shifts it again. In UTC+1, 09:35 becomes 10:35 in recdateTZ.
-                            tsLastPackar = JD.AddSeconds(DataRecord.packedTime)
-                            tsNextPackar = tsLastPackar.ToLocalTime()
-                            DataRecord.recdateTZ = tsNextPackar.ToString("yyyyMMddHHmm")
+                            dateUTC = JD.AddSeconds(DataRecord.packedTime)
+                            dateLocale = dateUTC.ToLocalTime()
+                            DataRecord.recdateTZ = dateLocale.ToString("yyyyMMddHHmm")
 
 
                             If DB.WeatherDatabase.LastDBTstamp < RecDate Then
@@ -260,7 +260,7 @@ Public Class XNETDll
                                 ' Do it like cumulus does it... Ensure archivelinterval is 1 if we are catching
                                 ' up data...
 
-                                If last = 1 Then DataRecord.archiveInterval = CByte(1)
+                                If last = 1 Then DataRecord.archiveInterval = 1
 
 
                                 If (minutesSinceLastPak > 0) _
@@ -352,14 +352,14 @@ Public Class XNETDll
 
                             DB.WeatherDatabase.LastDBTstamp = DataRecord.packedTime
                             If Not DB.WeatherDatabase.running Then
-                                formexe.LigneNr = Sen
+                                formexe.LigneNr = NumLigne
                                 Exit Sub
                             End If
                         End If ' packedTime
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                         MsgBox("Line " & ex.Message & "is not valid and will be skipped.")
                         If Not DB.WeatherDatabase.running Then
-                            formexe.LigneNr = Sen
+                            formexe.LigneNr = NumLigne
                             Exit Sub
                         End If
 
@@ -382,17 +382,17 @@ Public Class XNETDll
     ''' tsOffset.Seconds is only the seconds part of the offset, so a +01:00 offset adds 0.
     ''' </summary>
     Private Shared Function DatUTC2TS(ByVal recdate As String) As Long
-        Dim objDate, tsLastPackar As DateTime
-        Dim tsNextPack As Double
+        Dim objDate, dateUTC As DateTime
+        Dim secondes As Double
         objDate = New DateTime(recdate.Substring(0, 4), recdate.Substring(4, 2), recdate.Substring(6, 2), recdate.Substring(8, 2), recdate.Substring(10, 2), 0)
-        tsLastPackar = objDate.ToUniversalTime()
+        dateUTC = objDate.ToUniversalTime()
         Dim MyTimeZ As TimeZone = TimeZone.CurrentTimeZone
 
-        Dim tsOffset As TimeSpan = MyTimeZ.GetUtcOffset(tsLastPackar)
+        Dim tsOffset As TimeSpan = MyTimeZ.GetUtcOffset(dateUTC)
         Dim dStart As New DateTime(1970, 1, 1)
-        Dim zzz As TimeSpan = tsLastPackar - dStart
-        tsNextPack = zzz.TotalSeconds + tsOffset.Seconds
-        Return tsNextPack
+        Dim ecart As TimeSpan = dateUTC - dStart
+        secondes = ecart.TotalSeconds + tsOffset.Seconds
+        Return secondes
     End Function
     ''' <summary>
     ''' Formats the timestamp as UTC, with no local conversion, unlike Ts2DatTZ.

@@ -34,8 +34,8 @@ Friend Class formexe
     ''' <summary>
     ''' Shared busy-wait flag between Attente_DB and finTime.
     ''' </summary>
-    Shared f As Boolean
-    Shared connectErr As Boolean
+    Shared attenteEnCours As Boolean
+    Shared connexionOK As Boolean
     Dim l As Boolean
     ' init des données du fichier
     Public Pluie_Tot As Single
@@ -101,7 +101,7 @@ Friend Class formexe
 
 
         ' Automatic mode starts minimised to the tray and begins loading at once.
-        If I_auto = 1 Then                      ' lancement automatique
+        If I_auto = CheckState.Checked Then     ' lancement automatique
             NotifyIcon2.Visible = True
             Me.WindowState = FormWindowState.Minimized
             Charge()
@@ -154,7 +154,6 @@ Friend Class formexe
             retour = MsgBox("Altitude non renseignée", vbCritical, "Erreur")
         Else
             DB.WeatherDatabase.Altitude = CSng(Altitude.Text)
-            DB.WeatherDatabase.Altitude = DB.WeatherDatabase.Altitude
 
             XNETDll.NomFich = DB.WeatherDatabase.I_fichier
             ' Gestion accumulation Pluie
@@ -380,10 +379,6 @@ Friend Class formexe
     ''' not saved and the databases are not disconnected.
     ''' </summary>
     Private Sub formexe_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
-
-        eventArgs.Cancel = Cancel
         End
     End Sub
 
@@ -525,9 +520,9 @@ Friend Class formexe
     End Sub
     Private Sub AProposToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AProposToolStripMenuItem.Click
         ' About Box
-        Dim str As String = "Application: " + My.Application.Info.AssemblyName.ToString() + vbCrLf
+        Dim str As String = "Application: " + My.Application.Info.AssemblyName + vbCrLf
         str += "Version: " + If(My.Application.IsNetworkDeployed, My.Application.Deployment.CurrentVersion, My.Application.Info.Version).ToString() + vbCrLf
-        str += "Path: " + Application.StartupPath.ToString() + vbCrLf
+        str += "Path: " + Application.StartupPath + vbCrLf
         str += "Company: " + Application.CompanyName + vbCrLf
         str += "Product: " + Application.ProductName + vbCrLf
         MessageBox.Show(str)
@@ -561,7 +556,7 @@ Friend Class formexe
     ' Affiche l'enregistrement  en cours dans le groupe des données au fur et à mesure du défilement
     ' du fichier Data2
     Public Sub Affiche_Data()
-        ABaro.Text = DB.WeatherDatabase.VN(CDbl(XNETDll.DataRecord.sealevelpressure)).ToString()
+        ABaro.Text = DB.WeatherDatabase.VN(XNETDll.DataRecord.sealevelpressure).ToString()
         AGust.Text = XNETDll.DataRecord.hiWindSpeed.ToString()
         AWind.Text = XNETDll.DataRecord.windSpeed.ToString()
         ADir.Text = XNETDll.DataRecord.windDirection.ToString()
@@ -616,10 +611,10 @@ Friend Class formexe
     End Sub
     ''' <summary>
     ''' Waits out a lost database connection. Each pass starts the 5 s one-shot DBwait timer and
-    ''' spins on DoEvents until finTime clears f. That is up to 300 tries, 300 × 5 s = 25 minutes,
-    ''' before asking the user. Yes starts another 300 tries; No kills the process outright, so
-    ''' quitte_prog never runs and the INI is not saved. Returns True both after a reconnect and
-    ''' after a manual stop.
+    ''' spins on DoEvents until finTime clears attenteEnCours. That is up to 300 tries, 300 × 5 s
+    ''' = 25 minutes, before asking the user. Yes starts another 300 tries; No kills the process
+    ''' outright, so quitte_prog never runs and the INI is not saved. Returns True both after a
+    ''' reconnect and after a manual stop.
     ''' </summary>
     Public Function Attente_DB() As Boolean
         ' gestion timer
@@ -644,26 +639,24 @@ Friend Class formexe
                 If DB.WeatherDatabase.running = False Then
                     DB.WeatherDatabase.retry = False
                     DBwait.Close()
-                    Dim vec As TimeSpan = Now.TimeOfDay
-                    DB.WeatherDatabase.log("Accès DB KO arrêt manuel du chargement" & vec.ToString)
+                    DB.WeatherDatabase.log("Accès DB KO arrêt manuel du chargement" & Now.TimeOfDay.ToString)
                     Return True
                 End If
                 If DB.WeatherDatabase.running = True Then
-                    f = True
+                    attenteEnCours = True
                     DBwait.Start()
                     ' Keeps the UI responsive while finTime runs. The loop depends on finTime
-                    ' setting f to False.
-                    Do While f
+                    ' setting attenteEnCours to False.
+                    Do While attenteEnCours
                         Application.DoEvents()
                     Loop
-                    ' connectErr holds the result of DB.WeatherDatabase.TraitConnect from finTime. True ends
+                    ' connexionOK holds the result of DB.WeatherDatabase.TraitConnect from finTime. True ends
                     ' the wait.
-                    If connectErr Then
+                    If connexionOK Then
                         ' enrgt et continue
                         DB.WeatherDatabase.retry = False
                         DBwait.Close()
-                        Dim vec As TimeSpan = Now.TimeOfDay
-                        DB.WeatherDatabase.log("Accès DB OK" & vec.ToString)
+                        DB.WeatherDatabase.log("Accès DB OK" & Now.TimeOfDay.ToString)
                         Return True ' ressort signalement OK et on continue à charger
                     End If
                 End If
@@ -701,17 +694,18 @@ Friend Class formexe
     End Sub
     ''' <summary>
     ''' Elapsed handler of a System.Timers.Timer. It runs on a thread-pool thread, not the UI
-    ''' thread. f is cleared last, so the waiting loop only reads connectErr after it has been set.
+    ''' thread. attenteEnCours is cleared last, so the waiting loop only reads connexionOK after it
+    ''' has been set.
     ''' </summary>
     Private Sub finTime(ByVal sender As Object, ByVal e As System.EventArgs)
         ' timer sur attente accès DB
         DBwait.Stop()
         If DB.WeatherDatabase.TraitConnect() Then
-            connectErr = True
+            connexionOK = True
         Else
-            connectErr = False
+            connexionOK = False
         End If
-        f = False
+        attenteEnCours = False
 
     End Sub
 
