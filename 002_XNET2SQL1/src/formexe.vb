@@ -309,9 +309,9 @@ Friend Class formexe
         DB.WeatherDatabase.I_Out = False
         Dim secDansTZ As Short
 
-        Dim myTimeZone As getTimeZoneTest.TIME_ZONE_INFORMATION
-        myTimeZone = New getTimeZoneTest.TIME_ZONE_INFORMATION
-        getTimeZoneTest.GetTimeZoneInformation(myTimeZone)
+        Dim myTimeZone As FuseauHoraire.TIME_ZONE_INFORMATION
+        myTimeZone = New FuseauHoraire.TIME_ZONE_INFORMATION
+        FuseauHoraire.GetTimeZoneInformation(myTimeZone)
         secDansTZ = CShort((myTimeZone.Bias * -1) / 60)
 
         ' Récup TS dernier enregistrement

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-Module getTimeZoneTest
+Module FuseauHoraire
 
     ''' <summary>
     ''' Mirrors the Win32 TIME_ZONE_INFORMATION layout. The names are fixed 32-character Unicode
