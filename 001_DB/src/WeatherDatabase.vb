@@ -1,5 +1,4 @@
 Imports System.Runtime.InteropServices
-Imports System.Data.SqlClient
 Imports System.Data.Odbc
 
 
@@ -150,7 +149,7 @@ Public Class WeatherDatabase
     End Function
 
     Public Shared Function FormatDecimals(Valeur_A_Valider As Double, nbDec As Integer) As String
-        Return (Replace(Math.Round(Valeur_A_Valider, CShort(nbDec)), ",", "."))
+        Return (Replace(Math.Round(Valeur_A_Valider, nbDec), ",", "."))
     End Function
 
     ''' <summary>
@@ -417,10 +416,10 @@ Public Class WeatherDatabase
     ''' minimaxi row as well.
     ''' </summary>
     Public Shared Function insert_sun() As Boolean
-        Dim Bis As Boolean
-        Bis = dd00.IsDaylightSavingTime
+        Dim enHeureEte As Boolean
+        enHeureEte = dd00.IsDaylightSavingTime
         mysun = New Astronomy.SunCalculator
-        mysun.Init(I_Longitude, I_Latitude, CalculateLongitudeTimeZone(I_Longitude), Bis)
+        mysun.Init(I_Longitude, I_Latitude, CalculateLongitudeTimeZone(I_Longitude), enHeureEte)
 
         duree_jour(dd00)
         oldTstamp = ts00
@@ -444,9 +443,6 @@ Public Class WeatherDatabase
     ''' temperature. FROM_UNIXTIME is a MySQL function.
     ''' </summary>
     Public Shared Function insertAlldata() As Boolean
-        Dim Dst As DateTime = New DateTime(1970, 1, 1)
-        Dim result As DateTime = Dst.AddSeconds(DataRecord.packedTime)
-
         Dim insert As String = ""
 
         Try
@@ -817,7 +813,7 @@ Public Class WeatherDatabase
     ''' </summary>
     Public Shared Function NouvelleTable() As Boolean
         Dim qry As String
-        Dim coupletable As String
+        Dim creeTable As String
         Dim droptable As String
         Dim droptable2 As String
         Dim Retour As String
@@ -903,7 +899,7 @@ Public Class WeatherDatabase
         End Try
 
         ' tstamp is the primary key, so a second row with the same tstamp is rejected.
-        coupletable = "CREATE table   " & I_table & " ( tstamp bigint NOT NULL," _
+        creeTable = "CREATE table   " & I_table & " ( tstamp bigint NOT NULL," _
                       & "recdateUTC bigint,recdateTZ bigint,archiveInterval tinyint,winddir real,windspeed real,windgust real,indoorhumidity real,outdoorhumidity real,indoortemperature real,outdoortemperature real,hioutdoortemperature real,lowoutdoortemperature real," _
                       & "barometricpressure real,evapotranspiration real,uvindex real,solarradiation real,windchill real,indoorheatindex real,outdoorheatindex real,dewpoint real,frostpoint real,sealevelpressure real," _
                       & "barometer3H real,pressurealtitude real,cloudbase real,airdensity real,virtualtemperature real,vaporpressure real,windrun real,windrundaily real,windrunmonthly real,windrunyearly real,moonphase real,daily_ET real," _
@@ -916,25 +912,25 @@ Public Class WeatherDatabase
         If I_drv.Substring(0, 2) = "My" Then
             ' MySQL tables are created with InnoDB, which supports the transactions opened by
             ' prepare_inserts.
-            coupletable = coupletable & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
+            creeTable = creeTable & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
         End If
 
         If I_drv.Substring(0, 2) = "Po" Then
-            coupletable = coupletable & ";"
+            creeTable = creeTable & ";"
         End If
 
         ' Encode leaves the statement unchanged as long as every character is ASCII.
-        coupletable = Encode(coupletable)
+        creeTable = Encode(creeTable)
 
         Try
-            coupletable = Encode(coupletable)
-            cmd = New OdbcCommand(coupletable, MainConnection)
+            creeTable = Encode(creeTable)
+            cmd = New OdbcCommand(creeTable, MainConnection)
             cmd.ExecuteNonQuery()
             ' The index on recdatetz serves date-bounded queries such as calc_rad.
-            coupletable = " Create INDEX minimaxi_tz " _
+            creeTable = " Create INDEX minimaxi_tz " _
                       & " ON " & I_table & "(recdatetz) " _
                       & " Using btree "
-            cmd = New OdbcCommand(coupletable, MainConnection)
+            cmd = New OdbcCommand(creeTable, MainConnection)
             cmd.ExecuteNonQuery()
 
         Catch ex As Exception
@@ -962,7 +958,7 @@ Public Class WeatherDatabase
 
                 End Try
 
-                cmd = New OdbcCommand(coupletable, MainConnection)
+                cmd = New OdbcCommand(creeTable, MainConnection)
                 cmd.ExecuteNonQuery()
 
                 Try
@@ -1036,32 +1032,32 @@ Public Class WeatherDatabase
     ''' table and its rows.
     ''' </summary>
     Public Shared Function CreateTableSunwind() As Boolean
-        Dim couplesun As String
+        Dim creeSun As String
         Dim Retour As String
 
-        couplesun = "Create table IF NOT EXISTS  sun" & I_table & " ( tstamp bigint NOT NULL," _
+        creeSun = "Create table IF NOT EXISTS  sun" & I_table & " ( tstamp bigint NOT NULL," _
         & "recdateTZ bigint,Lever_jour bigint, coucher_jour bigint, duree_jour_minutes double ,soleil_jour_heures double DEFAULT NULL, jour_ensoleille tinyint DEFAULT 0," _
         & " vent_dom VARCHAR(3) NOT NULL ,N integer DEFAULT 0,NNE integer DEFAULT 0,NE integer DEFAULT 0,ENE integer DEFAULT 0,E integer DEFAULT 0,ESE integer DEFAULT 0,SE integer DEFAULT 0,SSE integer DEFAULT 0,S integer DEFAULT 0,SSO integer DEFAULT 0,SO integer DEFAULT 0,OSO integer DEFAULT 0,O integer DEFAULT 0,ONO integer DEFAULT 0,NO integer DEFAULT 0,NNO integer DEFAULT 0," _
         & "Solarrad_jour  double DEFAULT 0,Energie_jour  double DEFAULT 0,CONSTRAINT V" & I_table & "_pkey PRIMARY KEY (Tstamp) )"
 
         If I_drv.Substring(0, 2) = "My" Then
-            couplesun = couplesun & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
+            creeSun = creeSun & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
         End If
 
         If I_drv.Substring(0, 2) = "Po" Then
-            couplesun = couplesun & ";"
+            creeSun = creeSun & ";"
         End If
 
-        couplesun = Encode(couplesun)
+        creeSun = Encode(creeSun)
 
         Try
-            couplesun = Encode(couplesun)
-            cmd = New OdbcCommand(couplesun, MainConnection)
+            creeSun = Encode(creeSun)
+            cmd = New OdbcCommand(creeSun, MainConnection)
             cmd.ExecuteNonQuery()
-            couplesun = " Create INDEX minimaxi_tz " _
+            creeSun = " Create INDEX minimaxi_tz " _
         & " ON sun" & I_table & "(recdatetz) " _
         & " Using btree "
-            cmd = New OdbcCommand(couplesun, MainConnection)
+            cmd = New OdbcCommand(creeSun, MainConnection)
             cmd.ExecuteNonQuery()
             Return True
 
@@ -1089,19 +1085,19 @@ Public Class WeatherDatabase
     ' Calcul du TZ00 du DST00 et du TS00
     ''''''''''''''''''''''''''''''
     Public Shared Function tsZero(ByVal tstamp As ULong, ByRef ddTZ As String, ByRef dd00 As Date) As ULong
-        Dim Dst As DateTime = New DateTime(1970, 1, 1)
+        Dim epoch As DateTime = New DateTime(1970, 1, 1)
         ' tstamp is read as UTC Unix seconds: AddSeconds gives an unspecified DateTime, and
         ' ToLocalTime treats unspecified as UTC.
-        Dim result As DateTime = Dst.AddSeconds(tstamp)
-        Dim lres As DateTime
-        lres = result.ToLocalTime
+        Dim result As DateTime = epoch.AddSeconds(tstamp)
+        Dim dateLocale As DateTime
+        dateLocale = result.ToLocalTime
 
 
         ' ddTZ is the local calendar date with a literal 0000 for hours and minutes. Parsing it
         ' back gives local midnight, which ToUniversalTime turns into UTC. On a host at UTC+1, a
         ' record at 23:30 local gives a ts00 of 23:00 UTC on the previous UTC day. The day
         ' boundary follows the host time zone, not the station longitude.
-        ddTZ = lres.ToString("yyyyMMdd0000")
+        ddTZ = dateLocale.ToString("yyyyMMdd0000")
 
         dd00 = DateTime.ParseExact(ddTZ, "yyyyMMdd0000", Nothing)
         dd00 = dd00.ToUniversalTime
@@ -1218,7 +1214,7 @@ Public Class WeatherDatabase
             ' returned.
             qry = "update sun" & I_table & " set vent_dom='" & DirDom _
                 & "', soleil_jour_heures=" & MySunCalc.hSoleilJour & " , jour_ensoleille=" _
-                & CInt(MySunCalc.jourensoleille) & " , N=" & windsun.N _
+                & MySunCalc.jourensoleille & " , N=" & windsun.N _
                 & ",NNE=" & windsun.NNE & ",NE=" & windsun.NE & ",ENE=" & windsun.ENE _
                 & ",E=" & windsun.E & ",ESE=" & windsun.ESE & ",SE=" & windsun.SE _
                 & ",SSE=" & windsun.SSE & ",S=" & windsun.S _
@@ -1240,14 +1236,14 @@ Public Class WeatherDatabase
 
         Dim Dominant As Integer = 0
         Dim Direction As Integer
-        Dim Zayr As Integer = 0
-        For Zayr = 0 To 15
+        Dim secteur As Integer = 0
+        For secteur = 0 To 15
             ' The strict comparison keeps the lowest index on a tie, and with all counts zero
             ' Direction stays 0. MyDirAlpha is indexed in the same 0 to 15 order as
             ' update_sunwind.
-            If myhits(Zayr) > Dominant Then
-                Dominant = myhits(Zayr)
-                Direction = Zayr
+            If myhits(secteur) > Dominant Then
+                Dominant = myhits(secteur)
+                Direction = secteur
             End If
         Next
         Return MyDirAlpha(Direction)
@@ -1302,10 +1298,10 @@ Public Class WeatherDatabase
     ''' <summary>
     ''' Holds one row per day keyed by tstamp. Each minimum or maximum is stored with its value, its
     ''' Unix time and its yyyyMMddHHmm time. On an error, the table is dropped and the statement
-    ''' held in coupleminimaxi is run again.
+    ''' held in creeMinimaxi is run again.
     ''' </summary>
     Private Shared Function NouvelleTableMiniMaxi() As Boolean
-        Dim coupleminimaxi As String
+        Dim creeMinimaxi As String
         Dim droptable2 As String
         Dim qry As String
 
@@ -1313,7 +1309,7 @@ Public Class WeatherDatabase
             Return False
         End If
 
-        coupleminimaxi = "CREATE table  minimaxi" & I_table & " ( tstamp bigint NOT NULL,recdateTZ bigint,t_in_mini  real,TStamp_t_in_mini  bigint,recdateTZ_t_in_mini  bigint" _
+        creeMinimaxi = "CREATE table  minimaxi" & I_table & " ( tstamp bigint NOT NULL,recdateTZ bigint,t_in_mini  real,TStamp_t_in_mini  bigint,recdateTZ_t_in_mini  bigint" _
             & ",t_in_maxi  real,TStamp_t_in_maxi  bigint,recdateTZ_t_in_maxi  bigint,t_out_mini  real,TStamp_t_out_mini  bigint,recdateTZ_t_out_mini  bigint,t_out_maxi  real,TStamp_t_out_maxi  bigint,recdateTZ_t_out_maxi  bigint" _
                     & ",h_in_mini  real,TStamp_h_in_mini  bigint,recdateTZ_h_in_mini  bigint,h_in_maxi  real,TStamp_h_in_maxi  bigint,recdateTZ_h_in_maxi  bigint,h_out_mini  real,TStamp_h_out_mini  bigint" _
                     & ",recdateTZ_h_out_mini  bigint,h_out_maxi  real,TStamp_h_out_maxi  bigint,recdateTZ_h_out_maxi  bigint,chill_mini  real,TStamp_chill_mini  bigint,recdateTZ_chill_mini  bigint,chill_maxi  real" _
@@ -1332,23 +1328,23 @@ Public Class WeatherDatabase
 
         Try
             If I_drv.Substring(0, 2) = "My" Then
-                coupleminimaxi = coupleminimaxi & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
+                creeMinimaxi = creeMinimaxi & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
             End If
 
             If I_drv.Substring(0, 2) = "Po" Then
-                coupleminimaxi = coupleminimaxi _
+                creeMinimaxi = creeMinimaxi _
                               & ";"
             End If
-            coupleminimaxi = Encode(coupleminimaxi)
+            creeMinimaxi = Encode(creeMinimaxi)
 
-            cmd = New OdbcCommand(coupleminimaxi, MainConnection)
+            cmd = New OdbcCommand(creeMinimaxi, MainConnection)
             cmd.ExecuteNonQuery()
 
-            coupleminimaxi = " Create INDEX minimaxi_tz " _
+            creeMinimaxi = " Create INDEX minimaxi_tz " _
  & " ON minimaxi" & I_table & "(recdatetz) " _
  & " Using btree "
 
-            cmd = New OdbcCommand(coupleminimaxi, MainConnection)
+            cmd = New OdbcCommand(creeMinimaxi, MainConnection)
             cmd.ExecuteNonQuery()
 
             Return True
@@ -1368,7 +1364,7 @@ Public Class WeatherDatabase
                 End If
 
 
-                cmd = New OdbcCommand(coupleminimaxi, MainConnection)
+                cmd = New OdbcCommand(creeMinimaxi, MainConnection)
                 cmd.ExecuteNonQuery()
                 Return True
             Catch eex As Exception
@@ -1383,7 +1379,7 @@ Public Class WeatherDatabase
     End Function
 
     Private Shared Function NouvelleTableAlldata() As Boolean
-        Dim couplealldata As String
+        Dim creeAlldata As String
         Dim droptable As String
         Dim qry As String
 
@@ -1400,24 +1396,24 @@ Public Class WeatherDatabase
 
 
         ' bigint(20), and KEY with USING BTREE inside the column list, are MySQL syntax.
-        couplealldata = "  CREATE TABLE alldata" & I_table & " (DateTime datetime DEFAULT NULL, T double DEFAULT NULL, Tmax double DEFAULT NULL, Tmin double DEFAULT NULL, H double DEFAULT NULL, D double DEFAULT NULL, W double DEFAULT NULL, G double " _
+        creeAlldata = "  CREATE TABLE alldata" & I_table & " (DateTime datetime DEFAULT NULL, T double DEFAULT NULL, Tmax double DEFAULT NULL, Tmin double DEFAULT NULL, H double DEFAULT NULL, D double DEFAULT NULL, W double DEFAULT NULL, G double " _
                         & "DEFAULT NULL, B double DEFAULT NULL, RR double DEFAULT NULL, R double DEFAULT NULL, P double DEFAULT NULL, S double DEFAULT NULL, A double DEFAULT NULL,  tstamp bigint(20) " _
                         & "NOT NULL, PRIMARY KEY (tstamp), KEY id_index (DateTime) USING BTREE ) "
 
         Try
             If I_drv.Substring(0, 2) = "My" Then
-                couplealldata = couplealldata & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
+                creeAlldata = creeAlldata & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
 
 
             End If
 
             If I_drv.Substring(0, 2) = "Po" Then
-                couplealldata = couplealldata _
+                creeAlldata = creeAlldata _
                               & ";"
 
             End If
-            couplealldata = Encode(couplealldata)
-            cmd = New OdbcCommand(couplealldata, MainConnection)
+            creeAlldata = Encode(creeAlldata)
+            cmd = New OdbcCommand(creeAlldata, MainConnection)
 
             cmd.ExecuteNonQuery()
 
@@ -1434,7 +1430,7 @@ Public Class WeatherDatabase
 
                 End If
 
-                cmd = New OdbcCommand(couplealldata, MainConnection)
+                cmd = New OdbcCommand(creeAlldata, MainConnection)
                 cmd.ExecuteNonQuery()
                 Return True
             Catch eex As Exception
@@ -1806,9 +1802,9 @@ Public Class WeatherDatabase
     Public Shared Function ts2TZ(tstamp As ULong) As ULong
         Dim ch As ULong
         Dim tzDate As Date
-        Dim Dst As DateTime = New DateTime(1970, 1, 1)
+        Dim epoch As DateTime = New DateTime(1970, 1, 1)
 
-        Dim result As DateTime = Dst.AddSeconds(tstamp)
+        Dim result As DateTime = epoch.AddSeconds(tstamp)
         'module pour tz du tstamp
         tzDate = result.ToLocalTime
         ch = tzDate.ToString("yyyyMMdd0000")
@@ -1823,10 +1819,10 @@ Public Class WeatherDatabase
     ''' </summary>
     Public Shared Function Dat2Ts(ByRef Recdate As String) As ULong
 
-        Dim ff As DateTime = New DateTime(CInt(Recdate.Substring(0, 4)), CInt(Recdate.Substring(4, 2)), CInt(Recdate.Substring(6, 2)), CInt(Recdate.Substring(8, 2)), CInt(Recdate.Substring(10, 2)), 0)
+        Dim dateLocale As DateTime = New DateTime(CInt(Recdate.Substring(0, 4)), CInt(Recdate.Substring(4, 2)), CInt(Recdate.Substring(6, 2)), CInt(Recdate.Substring(8, 2)), CInt(Recdate.Substring(10, 2)), 0)
 
-        Dim step2 As DateTime = ff.ToUniversalTime
-        Dim dif As Long = DateDiff("s", New DateTime(1970, 1, 1, 0, 0, 0).ToUniversalTime, step2)
+        Dim dateUTC As DateTime = dateLocale.ToUniversalTime
+        Dim dif As Long = DateDiff("s", New DateTime(1970, 1, 1, 0, 0, 0).ToUniversalTime, dateUTC)
         Return CULng(dif)
 
     End Function
@@ -1837,10 +1833,10 @@ Public Class WeatherDatabase
     ''' </summary>
     Public Shared Function Dat2TsTZ(ByRef Recdate As String) As ULong
 
-        Dim ff As DateTime = New DateTime(CInt(Recdate.Substring(0, 4)), CInt(Recdate.Substring(4, 2)), CInt(Recdate.Substring(6, 2)), CInt(Recdate.Substring(8, 2)), CInt(Recdate.Substring(10, 2)), 0)
+        Dim dateLocale As DateTime = New DateTime(CInt(Recdate.Substring(0, 4)), CInt(Recdate.Substring(4, 2)), CInt(Recdate.Substring(6, 2)), CInt(Recdate.Substring(8, 2)), CInt(Recdate.Substring(10, 2)), 0)
 
-        Dim FinJournée As DateTime = New DateTime(1970, 1, 1, 0, 0, 0).ToUniversalTime
-        Dim dif As Long = DateDiff("s", FinJournée, ff)
+        Dim epoch As DateTime = New DateTime(1970, 1, 1, 0, 0, 0).ToUniversalTime
+        Dim dif As Long = DateDiff("s", epoch, dateLocale)
 
         Return CULng(dif)
     End Function
@@ -1850,8 +1846,7 @@ Public Class WeatherDatabase
     ''' </summary>
     Public Shared Function Ts2Dat(ByRef _UnixTimeStamp As ULong) As String
         Dim start As DateTime = New DateTime(1970, 1, 1, 0, 0, 0)
-        Dim start2 As DateTime = start
-        Return Format(start2.AddSeconds(_UnixTimeStamp), "yyyyMMddHHmm")
+        Return Format(start.AddSeconds(_UnixTimeStamp), "yyyyMMddHHmm")
 
     End Function
     ''' <summary>
@@ -1859,8 +1854,7 @@ Public Class WeatherDatabase
     ''' </summary>
     Public Shared Function Ts2DatTZ(ByRef _UnixTimeStamp As ULong) As String
         Dim start As DateTime = New DateTime(1970, 1, 1, 0, 0, 0)
-        Dim start2 As DateTime = start
-        Return CStr(Format(start2.AddSeconds(_UnixTimeStamp).ToLocalTime, "yyyyMMddHHmm"))
+        Return Format(start.AddSeconds(_UnixTimeStamp).ToLocalTime, "yyyyMMddHHmm")
 
     End Function
     '''''''calcul du DR depuis la dbase
@@ -1927,14 +1921,12 @@ Public Class WeatherDatabase
             ' Without one, station pressure is derived from sea-level pressure. Both use a
             ' straight 0.120482 times Altitude: an Altitude of 200 gives 24.1.
             If Not DataRecord.barometer = 0 Then
-                DataRecord.barometer = DataRecord.barometer
                 If DataRecord.sealevelpressure = 0 Then
                     DataRecord.sealevelpressure = Prel(DataRecord.barometer, Altitude)
                 End If
             Else
                 DataRecord.barometer = Barom(DataRecord.sealevelpressure, Altitude)
             End If
-            DataRecord.insideTemp = DataRecord.insideTemp
             ' A reading below -100 is taken as invalid, and the previous record's outside
             ' temperature, high and low are reused. Last_DB_DATA does not load these three, so
             ' they come from the record kept in memory, or zero if there is none.
@@ -1992,7 +1984,7 @@ Public Class WeatherDatabase
             ' a nine-digit value so the Substring calls below stay in range. Its day, month and
             ' year digits match no recorded yyyyMMddHHmm value, so every total below restarts.
             If Old_datarecord.recdateTZ < 1000000000 Then
-                Old_datarecord.recdateTZ = &H5F5E100UL
+                Old_datarecord.recdateTZ = 100000000UL
             End If
             ' Day, month and year changes are found by comparing digit positions 6-7, 4-5 and 0-3
             ' of recdateTZ, read as yyyyMMddHHmm. On a change, the period total restarts from this
@@ -2183,7 +2175,7 @@ Public Class WeatherDatabase
         ' Values above 0 are clamped to 0.
         If FP > 0 Then FP = 0
 
-        FrostPoint = Math.Round(CDbl(FP), 4)
+        FrostPoint = Math.Round(FP, 4)
 
     End Function
     '''''heure d'été jour (30 jours)
