@@ -1,5 +1,4 @@
 Imports System.Data.Odbc
-Imports System.Data.SqlClient
 
 
 Public Module MinMax
@@ -93,9 +92,6 @@ Public Module MinMax
     Function traite_Sonde(ByVal Value As Single, i As Integer) As Boolean
         Dim RecDateString As String
 
-        If IsNothing(CType(SondeMin(1).ValSonde, Single)) Then
-        End If
-
         Dim dateTime As New DateTime(1970, 1, 1)
 
         Dim RecDate As Date = dateTime.AddSeconds(DataRecord.packedTime).ToLocalTime()
@@ -122,7 +118,7 @@ Public Module MinMax
 
         ' Using <= here and >= below means a reading equal to the current extreme still moves its
         ' times forward, so a repeated extreme is dated at its latest occurrence.
-        If Value <= CType(SondeMin(i).ValSonde, Single) Then
+        If Value <= SondeMin(i).ValSonde Then
             SondeMin(i).ValSonde = Value
             SondeMin(i).Tstamp = DataRecord.packedTime
             SondeMin(i).RecDateTZ = recordateTZ
@@ -143,13 +139,13 @@ Public Module MinMax
     ''' </summary>
     Function recup_minmax() As Boolean
 
-        Dim myval As String
+        Dim recupCall As String
         Try
 
             If WeatherDatabase.MainConnection.State = ConnectionState.Closed Then Return False
             ' "order by 1 desc limit 1" sorts on the first selected column, tstamp, and keeps only
             ' the newest min/max row.
-            myval = "select tstamp," _
+            recupCall = "select tstamp," _
             + "recdatetz ," _
             + " t_in_mini," _
             + "TStamp_t_in_mini  ," _
@@ -220,7 +216,7 @@ Public Module MinMax
 
             If WeatherDatabase.MainConnection.State = ConnectionState.Closed Then Return False
             Try
-                cmd = New OdbcCommand(myval, MainConnection)
+                cmd = New OdbcCommand(recupCall, MainConnection)
                 Reader = cmd.ExecuteReader
             Catch ex As Exception
                 log("recup_minmax" + vbCr + ex.ToString + vbCr)
@@ -706,7 +702,7 @@ Public Module MinMax
             SondeJour(25).ValSonde = CType(Reader(10), Single)
             ' Reader(11) repeats the sum(instantrain) of Reader(0). Slot 21 gets that sum plus the
             ' current rain, while slot 18 gets it alone.
-            SondeJour(21).ValSonde = CType(Reader(11), Single) + CType(DataRecord.rain, Single)
+            SondeJour(21).ValSonde = CType(Reader(11), Single) + DataRecord.rain
             SondeJour(23).ValSonde = CType(Reader(12), Single)
             SondeJour(24).ValSonde = CType(Reader(13), Single)
             SondeAvg(17).ValSonde = Reader(14)
@@ -727,16 +723,16 @@ Public Module MinMax
     ''' Sets CurrentMinMax to the largest stored tstamp and recdatetz.
     ''' </summary>
     Function Get_MinMax() As Boolean
-        Dim avg_tstamp As String = ""
+        Dim MaxCall As String = ""
 
         If WeatherDatabase.MainConnection.State = ConnectionState.Closed Then Return False
 
         ' The two maxima are taken independently, so they describe the same row only while both
         ' columns grow together.
-        avg_tstamp = "SELECT  max(tstamp),max(recdatetz) FROM minimaxi" + I_table + ";"
+        MaxCall = "SELECT  max(tstamp),max(recdatetz) FROM minimaxi" + I_table + ";"
 
         Try
-            cmd = New OdbcCommand(avg_tstamp, MainConnection)
+            cmd = New OdbcCommand(MaxCall, MainConnection)
             Reader = cmd.ExecuteReader
             Reader.Read()
             ' An aggregate query returns one row even on an empty table, with NULL in both
