@@ -104,7 +104,6 @@ Public Class XNETDll
         Dim I As Integer
         Dim Tableau() As String
         Dim Champ As String
-        Dim Datfich As Object = Nothing
         formexe.Timer2.Stop()
         If DB.WeatherDatabase.I_drv = Nothing Then
             Exit Sub
@@ -161,16 +160,13 @@ Public Class XNETDll
             Champ = ";"
 
             Try
-                Dim rainVa As Single
                 Dim minutesSinceLastPak As Long
                 Dim LastRecDate, RecDate, RecDateTZ As ULong
                 Dim dateUTC, dateLocale, JD As DateTime
-                Dim tz As TimeSpan
                 Dim offset As Integer
                 Dim TstampTZ As ULong
                 Dim Ligne As String
                 Dim NumLigne As Integer
-                Dim ff As Integer
                 Dim dDATE As Date
                 Dim MyTimeZ As TimeZone
                 Dim dLast() As String
@@ -193,14 +189,11 @@ Public Class XNETDll
                 dLast(1) = (1000000 + CInt(dLast(1))).ToString.Substring(1, 6)
                 dDATE = New DateTime(dLast(0).Trim().Substring(0, 4), dLast(0).Substring(4, 2), dLast(0).Substring(6, 2), dLast(1).Substring(0, 2), dLast(1).Substring(2, 2), 0)
                 MyTimeZ = TimeZone.CurrentTimeZone
-                tz = MyTimeZ.GetUtcOffset(dDATE)
                 offset = MyTimeZ.GetUtcOffset(dDATE).TotalSeconds
                 LastRecDate = CULng((dLast(0) & dLast(1)).Substring(0, 12))
                 ' RecDate and packedTime follow the same convention as Dat2Ts. That keeps the
                 ' comparison with LastDBTstamp consistent.
                 RecDate = Dat2Ts(LastRecDate.ToString)
-                ff = 0
-                If MyTimeZ.IsDaylightSavingTime(dDATE) Then ff = 3600
                 TstampTZ = Dat2Ts(LastRecDate.ToString) + offset
                 RecDateTZ = CULng(DB.WeatherDatabase.Ts2Dat(TstampTZ))
 
@@ -300,9 +293,6 @@ Public Class XNETDll
                                         ' Rain is rounded to 0.1 before the coefficient, so the
                                         ' product can carry more decimals.
                                         DataRecord.rain = Math.Round(CSng(dd(15)), 1) * I_CoeffPluie
-                                        If DataRecord.rain > 0 Then
-                                            rainVa = DataRecord.rain
-                                        End If
                                         DataRecord.rain_daily = Math.Round(CSng(dd(16)), 1) * I_CoeffPluie
                                         ' rain_total is a running sum of each stored record's
                                         ' rain, not the daily figure in dd(16).
