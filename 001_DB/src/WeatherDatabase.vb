@@ -312,10 +312,10 @@ Public Class WeatherDatabase
             For i = 0 To ex.Errors.Count - 1
                 err.Append("Index #" & i.ToString() & ControlChars.NewLine _
                     & "Message: " & ex.Errors(i).Message _
-                    & ControlChars.NewLine & "LineNumber: " _
-                    & ex.Errors(i).ToString & ControlChars.NewLine _
+                    & ControlChars.NewLine & "NativeError: " _
+                    & ex.Errors(i).NativeError & ControlChars.NewLine _
                     & "Source: " & ex.Errors(i).Source & ControlChars.NewLine _
-                    & "Procedure: " & ex.Errors(i).ToString _
+                    & "SQLState: " & ex.Errors(i).SQLState _
                     & ControlChars.NewLine & "Erreur à l'insertion " & DataRecord.packedTime & " " & DataRecord.recdateTZ.ToString() _
                     & "  err" & Chr(13) & Insert & Chr(13) & ex.ToString())
             Next
@@ -473,10 +473,10 @@ Public Class WeatherDatabase
             For i As Integer = 0 To ex.Errors.Count - 1
                 err.Append("Index #" & i.ToString() & ControlChars.NewLine _
                     & "Message: " & ex.Errors(i).Message _
-                    & ControlChars.NewLine & "LineNumber: " _
-                    & ex.Errors(i).ToString & ControlChars.NewLine _
+                    & ControlChars.NewLine & "NativeError: " _
+                    & ex.Errors(i).NativeError & ControlChars.NewLine _
                     & "Source: " & ex.Errors(i).Source & ControlChars.NewLine _
-                    & "Procedure: " & ex.Errors(i).ToString _
+                    & "SQLState: " & ex.Errors(i).SQLState _
                      & ControlChars.NewLine)
             Next
 

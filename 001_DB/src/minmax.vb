@@ -457,9 +457,9 @@ Public Module MinMax
             For i As Integer = 0 To ex.Errors.Count - 1
                 errorMessages.Append("Index #" & i.ToString() & vbCrLf &
                                          "Message: " & ex.Errors(i).Message & vbCrLf &
-                                         "LineNumber: " & ex.Errors(i).ToString & vbCrLf &
+                                         "NativeError: " & ex.Errors(i).NativeError & vbCrLf &
                                          "Source: " & ex.Errors(i).Source & vbCrLf &
-                                        "Procedure: " & ex.Errors(i).ToString & vbCrLf)
+                                        "SQLState: " & ex.Errors(i).SQLState & vbCrLf)
             Next
             log("Erreur SQL : minimaxi" + I_table + errorMessages.ToString)
             Return False

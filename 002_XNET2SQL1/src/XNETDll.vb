@@ -194,7 +194,7 @@ Public Class XNETDll
                 ' RecDate and packedTime follow the same convention as Dat2Ts. That keeps the
                 ' comparison with LastDBTstamp consistent.
                 RecDate = Dat2Ts(LastRecDate.ToString)
-                TstampTZ = Dat2Ts(LastRecDate.ToString) + offset
+                TstampTZ = RecDate + offset
                 RecDateTZ = CULng(DB.WeatherDatabase.Ts2Dat(TstampTZ))
 
                 ' if the last record is before the last packet date stamp of the DB, Leave.
