@@ -31,16 +31,13 @@ Public Class XNETDll
     Public Shared Function Dat2Ts(ByRef Recdate As String) As ULong
         ' This sub will take a date like 200911120935 (12/11/09 09:35)
         ' And make a timestamp that is useable by ExDetect2 (Unix Time)
-        Dim objDate, JD As Date
-        Dim tt As Double
+        Dim objDate, epoch As Date
         ' Set the initial date
-        JD = #1/1/1970#
-        Dim MyTimeZ As TimeZone = TimeZone.CurrentTimeZone
+        epoch = #1/1/1970#
         ' Pick out the year/month/day/hour/minute from the string YYYYMMDDHHMM
         objDate = New DateTime(Recdate.Substring(0, 4), Recdate.Substring(4, 2), Recdate.Substring(6, 2), Recdate.Substring(8, 2), Recdate.Substring(10, 2), 0)
-        tt = CULng(DateDiff("s", JD, objDate))
         'Return the seconds since the start of the Unix Epoch
-        Return tt
+        Return CULng(DateDiff("s", epoch, objDate))
     End Function
     ''' <summary>
     ''' The DateTime built here has Unspecified kind, so ToLocalTime treats the seconds as UTC
@@ -57,15 +54,15 @@ Public Class XNETDll
     ''' </summary>
     Public Shared Function Dat2TsTZ(ByRef Recdate As String) As ULong
         ' This sub will take a local date like 200911120935 (12/11/09 09:35)
-        Dim objDate, objDateZ, JD As DateTime
+        Dim objDate, objDateZ, epoch As DateTime
         Dim unixTimestamp As ULong
         ' Pick out the year/month/day/hour/minute from the string YYYYMMDDHHMM
         objDate = New DateTime(Recdate.Substring(0, 4), Recdate.Substring(4, 2), Recdate.Substring(6, 2), Recdate.Substring(8, 2), Recdate.Substring(10, 2), 0)
         objDateZ = objDate.ToUniversalTime()
 
-        JD = #1/1/1970#
+        epoch = #1/1/1970#
         ' Set the initial date
-        unixTimestamp = DateDiff("s", JD, objDateZ)
+        unixTimestamp = DateDiff("s", epoch, objDateZ)
         ' Subtract the difference
         Return unixTimestamp
     End Function
@@ -162,7 +159,7 @@ Public Class XNETDll
             Try
                 Dim minutesSinceLastPak As Long
                 Dim LastRecDate, RecDate, RecDateTZ As ULong
-                Dim dateUTC, dateLocale, JD As DateTime
+                Dim dateUTC, dateLocale, epoch As DateTime
                 Dim offset As Integer
                 Dim TstampTZ As ULong
                 Dim Ligne As String
@@ -236,10 +233,10 @@ Public Class XNETDll
                         If DataRecord.packedTime > DB.WeatherDatabase.TstampInit Then
 
 
-                            JD = #1/1/1970#
+                            epoch = #1/1/1970#
                             ' packedTime holds local wall time counted as UTC, so ToLocalTime
                             ' shifts it again. In UTC+1, 09:35 becomes 10:35 in recdateTZ.
-                            dateUTC = JD.AddSeconds(DataRecord.packedTime)
+                            dateUTC = epoch.AddSeconds(DataRecord.packedTime)
                             dateLocale = dateUTC.ToLocalTime()
                             DataRecord.recdateTZ = dateLocale.ToString("yyyyMMddHHmm")
 
